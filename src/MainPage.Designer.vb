@@ -286,7 +286,9 @@ Partial Class MainPage
         '
         'txTanggal
         '
+        Me.txTanggal.CustomFormat = "dd MMM yyyy"
         Me.txTanggal.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.2!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txTanggal.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.txTanggal.Location = New System.Drawing.Point(141, 284)
         Me.txTanggal.Margin = New System.Windows.Forms.Padding(2, 2, 2, 2)
         Me.txTanggal.Name = "txTanggal"
