@@ -1,0 +1,54 @@
+Imports System.Data.SQLite
+Imports System.IO
+
+Public Class ModeTests
+    Private Shared Sub PrepareLists()
+        Query("Ripper", "insert into Ripper_RejectTipe (Deskripsi, FACode) values ('Filter', 'FA000000001') insert into Ripper_RejectTipe (Deskripsi, FACode) values ('Filter', 'FA000000002')")
+        Query("Ripper", "insert into Ripper_TipeCF (Deskripsi, CF) values ('Kering', 'CF-01')")
+        Using c As New SQLiteConnection("Data Source=" & Path.Combine(WorkDir, "myDB.s3db"))
+            c.Open()
+            Using cmd As New SQLiteCommand("update config set Ayakan='2', CF='3'", c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CigaretteRejectListsEachRejectTypeOnce()
+        Ui.Run(Sub()
+                   Dim main As MainPage = Start("CIGARETTE REJECT", prepare:=AddressOf PrepareLists)
+                   Assert.Equal("CIGARETTE REJECT", main.btMode.Text)
+                   Assert.Equal({"Filter"}, main.txTipe.Items.Cast(Of String))
+                   Assert.False(main.txTipe.Enabled)
+                   Assert.Equal("Tipe RS", main.lbTipe.Text)
+               End Sub)
+    End Sub
+
+    ''' <summary>What each mode shows: chooser, link-up, FA code, PO/batch, tare, cut filler, type list, resource.</summary>
+    <Theory>
+    <InlineData("SAPON", "-|LU|-|-|-|-|-|-")>
+    <InlineData("CIGARETTE REJECT", "Choose Cig|LU|FA|PO Number|-|-|Tipe RS:Filter|RS")>
+    <InlineData("CF KURASAN", "Choose CF|LU|-|Batch|tare 3|-|Tipe:LES,NON LES|-")>
+    <InlineData("RETURN AYAKAN", "Choose Cig|LU|FA|-|tare 2|CF|Tipe RS:Filter|-")>
+    <InlineData("MAKER", "Choose Cig|LU|-|Batch|-|-|Tipe:LES,NON LES|-")>
+    <InlineData("OUTPUT", "Choose Cig|-|-|Batch|-|-|Tipe:LES,NON LES|-")>
+    <InlineData("PACKER", "Choose Cig|LU|-|Batch|-|-|Tipe:LES,NON LES|-")>
+    <InlineData("SPILLAGE FEEDER", "Choose CF|LU|-|Batch|-|-|Tipe CF:Kering|-")>
+    <InlineData("WINNOWER", "-|LU|-|-|-|-|-|-")>
+    Public Sub EachModeShowsItsFields(ByVal mode As String, ByVal expected As String)
+        Ui.Run(Sub()
+                   Dim m As MainPage = Start(mode, prepare:=AddressOf PrepareLists)
+                   Dim shown As String = String.Join("|", {
+                       If(m.btChooseCode.Visible, m.btChooseCode.Text, "-"),
+                       If(m.txLinkUp.Visible, "LU", "-"),
+                       If(m.txFACode.Visible, "FA", "-"),
+                       If(m.txPONumber.Visible, m.lbPONumber.Text, "-"),
+                       If(m.txPengurang.Visible, "tare " & m.txPengurang.Text, "-"),
+                       If(m.txCutFiller.Visible, "CF", "-"),
+                       If(m.txTipe.Visible, m.lbTipe.Text & ":" & String.Join(",", m.txTipe.Items.Cast(Of String)), "-"),
+                       If(m.txResource.Visible, "RS", "-")})
+                   Assert.Equal(expected, shown)
+                   Assert.Equal(mode, m.btMode.Text)
+               End Sub)
+    End Sub
+End Class
