@@ -1,6 +1,7 @@
 Imports System.Data.SQLite
 Imports System.IO
 
+<Collection("Station")>
 Public Class ModeTests
     Private Shared Sub PrepareLists()
         Query("Ripper", "insert into Ripper_RejectTipe (Deskripsi, FACode) values ('Filter', 'FA000000001') insert into Ripper_RejectTipe (Deskripsi, FACode) values ('Filter', 'FA000000002')")

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 
+<Collection("Station")>
 Public Class StartTests
     <Fact>
     Public Sub FirstStartRegistersThisComputerAndEncryptsThePasswords()
@@ -56,13 +57,15 @@ Public Class StartTests
                                                f.Button1.PerformClick()
                                            End Sub)
                    Dim args As New ApplicationServices.UnhandledExceptionEventArgs(False, New InvalidOperationException("Koneksi gagal"))
+                   ' The handler My.Application raises for an error nothing caught (the application's exit left out).
                    Dim app As New QuanoRia.My.MyApplication
-                   GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnUnhandledException", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, {args})
+                   Dim handler As MethodInfo = app.GetType.GetMethod("MyApplication_UnhandledException", BindingFlags.NonPublic Or BindingFlags.Instance)
+                   handler.Invoke(app, {app, args})
                    Assert.StartsWith("Koneksi gagal", shown)
                    Assert.True(args.ExitApplication)
                    ' The framework's own "collection was modified" error is passed over silently.
                    args = New ApplicationServices.UnhandledExceptionEventArgs(False, New InvalidOperationException("Collection was modified; enumeration operation may not execute."))
-                   GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnUnhandledException", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, {args})
+                   handler.Invoke(app, {app, args})
                    Assert.False(args.ExitApplication)
                End Sub)
     End Sub

@@ -5,6 +5,7 @@ Imports System.IO
 ''' The scale on COM1 of the working folder: the scale stand-in, or for frames no scale sends, a
 ''' second pseudo-terminal that the test writes into. Needs the modem-line shim preloaded (tests/run).
 ''' </summary>
+<Collection("Station")>
 Public Class WeightTests
     Private Shared Sub ScaleStandIn(ByVal reading As String)
         File.WriteAllText(Path.Combine(WorkDir, "scale.txt"), reading)

@@ -26,10 +26,6 @@ Public Module Station
         Dim data As String = Path.Combine(Path.GetTempPath(), "quanoria-tests-data")
         If Directory.Exists(data) Then Directory.Delete(data, True)
         server = Process.Start(New ProcessStartInfo("mono", """" & StubProgram("SqlServer") & """ " & Port & " """ & data & """") With {.UseShellExecute = False})
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub()
-                                                            server.Kill()
-                                                            StopHelpers()
-                                                        End Sub
         For i As Integer = 1 To 100
             Try
                 Using c As New TcpClient("127.0.0.1", Port)
@@ -102,6 +98,12 @@ Public Module Station
             If IO.File.Exists(waitFor) Then Exit Sub
             Threading.Thread.Sleep(50)
         Next
+    End Sub
+
+    Public Sub StopAll()
+        StopHelpers()
+        If server IsNot Nothing Then server.Kill()
+        server = Nothing
     End Sub
 
     Private Sub StopHelpers()
