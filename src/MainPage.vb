@@ -1137,7 +1137,7 @@ Public Class MainPage
             tcmOk.cf = True
             ' CF mode lists item codes together with their CF type. The type is set only when it
             ' matches an item in the type list.
-            tcmOk.strsql = "select ItemCodeCFID,Deskripsi from " & DBName & "_itemcodecf  where deskripsi like '%#FILTER#%' order by deskripsi"
+            tcmOk.strsql = "select ItemCodeCFID,p.Deskripsi,tp.Deskripsi TipeCF from " & DBName & "_itemcodecf p left join " & DBName & "_tipecf tp on p.deskripsi=tp.cf where p.deskripsi like '%#FILTER#%' order by p.deskripsi"
 
             Dim sqd As New SqlClient.SqlDataAdapter("select ItemCodeCFID,p.Deskripsi,tp.Deskripsi TipeCF from " & DBName & "_itemcodecf p left join " & DBName & "_tipecf tp on p.deskripsi=tp.cf order by p.deskripsi", sql_conn)
             Dim dt As New DataTable

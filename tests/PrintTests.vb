@@ -84,6 +84,8 @@ Public Class PrintTests
                    Messages.Clear()
                    main.Dispose()
                    main = Start("CIGARETTE REJECT")
+                   main.ckRealTime.Checked = False
+                   main.txShift.Text = "1"
                    main.txLinkUp.Text = "LI01"
                    main.txCigaretteCode.Text = "C1"
                    main.txFACode.Text = "FA123"

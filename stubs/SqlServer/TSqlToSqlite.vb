@@ -230,6 +230,7 @@ Public Module TSqlToSqlite
             End Select
         Next
         If Word(sig(0)) = "insert" Then MarkInsertDates(sig, tables, markDate)
+        NameColumnsAsWritten(sig)
 
         ' Each TOP becomes a LIMIT at the end of its own select, or of the subquery holding it.
         Dim sb As New StringBuilder
@@ -248,6 +249,37 @@ Public Module TSqlToSqlite
         st.Text = sb.ToString
         Return st
     End Function
+
+    ''' <summary>
+    ''' SQL Server names a result column that is a plain column reference as the query writes it
+    ''' (p.FACode gives "FACode"); SQLite takes the spelling of the column's definition.
+    ''' </summary>
+    Private Sub NameColumnsAsWritten(ByVal sig As List(Of SqlToken))
+        Dim live As List(Of SqlToken) = sig.FindAll(Function(t) t.Text <> "")
+        Dim k As Integer = live.FindIndex(Function(t) Word(t) = "select")
+        If k < 0 Then Exit Sub
+        k += 1
+        If k < live.Count AndAlso (Word(live(k)) = "distinct" OrElse Word(live(k)) = "all") Then k += 1
+        Dim item As New List(Of SqlToken)
+        Dim depth As Integer = 0
+        While k <= live.Count
+            Dim t As SqlToken = If(k < live.Count, live(k), Nothing)
+            If t IsNot Nothing AndAlso t.Text = "(" Then depth += 1
+            If t IsNot Nothing AndAlso t.Text = ")" Then depth -= 1
+            If t Is Nothing OrElse depth < 0 OrElse (depth = 0 AndAlso (t.Text = "," OrElse Array.IndexOf({"from", "where", "order", "group", "union", "into"}, Word(t)) >= 0)) Then
+                Dim simple As Boolean = item.Count = 1 OrElse (item.Count = 3 AndAlso item(1).Text = ".")
+                If simple AndAlso RegularExpressions.Regex.IsMatch(item(item.Count - 1).Text, "^""?\w+""?$") Then
+                    Dim last As SqlToken = item(item.Count - 1)
+                    last.Text &= " AS """ & last.Text.Trim(""""c) & """"
+                End If
+                If t Is Nothing OrElse t.Text <> "," Then Exit While
+                item.Clear()
+            Else
+                item.Add(t)
+            End If
+            k += 1
+        End While
+    End Sub
 
     ''' <summary>
     ''' INSERT INTO T (columns) SELECT/VALUES values: a value put into a datetime column is a date.
