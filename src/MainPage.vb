@@ -1100,6 +1100,7 @@ Public Class MainPage
             frmHistory.btReprint.Show()
             frmHistory.sql_conn = sql_conn
             frmHistory.Show()
+            hist = frmHistory
         End Try
         ' Refresh and header sync run on the kept History instance.
         hist.btRefresh.PerformClick()

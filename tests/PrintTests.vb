@@ -20,7 +20,7 @@ Public Class PrintTests
         Ui.Run(Sub()
                    Dim main As MainPage = Start("SAPON")
                    AnswerPassword("ripper")
-                   Answer(Of Form)(Sub(d)
+                   AnswerDialog("Print", Sub(d)
                                        FindControls(Of ComboBox)(d)(0).SelectedItem = "PDF"
                                        Press(d, "OK")
                                    End Sub)

@@ -37,7 +37,7 @@ Public Module Ui
                          finished.Set()
                      End Try
                  End Sub)
-        If Not finished.Wait(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("the forms did not answer")
+        If Not finished.Wait(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("the forms did not answer")
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
@@ -60,6 +60,11 @@ Public Module Ui
                                          p.txPassword.Text = text
                                          p.Button1.PerformClick()
                                      End Sub)
+    End Sub
+
+    ''' <summary>Answers the next of Mono's common dialogs (print, save) titled title.</summary>
+    Public Sub AnswerDialog(ByVal title As String, ByVal act As Action(Of Form))
+        pending.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) f.GetType.Name = "DialogForm" AndAlso f.Text = title, act))
     End Sub
 
     ''' <summary>Types text into Visual Basic's InputBox and presses OK.</summary>
