@@ -1,0 +1,95 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+
+''' <summary>The master lists behind the password, on the List form that DataGridViewLib builds.</summary>
+<Collection("Station")>
+Public Class ListTests
+    Private Shared Sub Key(ByVal target As Control, ByVal keys As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New KeyEventArgs(keys)})
+    End Sub
+
+    Private Shared Sub Type(ByVal dg As DataGridView, ByVal row As Integer, ByVal text As String)
+        dg.CurrentCell = dg.Rows(row).Cells("Deskripsi")
+        dg.BeginEdit(True)
+        dg.EditingControl.Text = text
+        dg.EndEdit()
+    End Sub
+
+    Private Shared Function Saved() As String()
+        Return Query("Ripper", "select Deskripsi from Ripper_Resource order by ResourceID").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString).ToArray
+    End Function
+
+    <Fact>
+    Public Sub ResourceListAddsEditsAndDeletesRows()
+        Ui.Run(Sub()
+                   Dim main As MainPage = Start("CIGARETTE REJECT", prepare:=Sub() Query("Ripper", "insert into Ripper_Resource (Deskripsi) values ('RS A') insert into Ripper_Resource (Deskripsi) values ('RS C')"))
+                   AnswerPassword("ripper")
+                   main.btResource.PerformClick()
+                   Dim list As List = Application.OpenForms.OfType(Of List).Single
+                   Dim dg As DataGridView = list.DG
+                   Assert.Equal("Resource", list.Text)
+                   Assert.Equal("Resource", dg.Columns("Deskripsi").HeaderText)
+                   Assert.False(dg.Columns("ResourceID").Visible)
+                   ' A new row typed in is inserted by Save and gets its ID.
+                   Type(dg, dg.RowCount - 1, "RS B")
+                   list.btSave.PerformClick()
+                   Assert.Equal({"RS A", "RS C", "RS B"}, Saved())
+                   Assert.Equal(Query("Ripper", "select ResourceID from Ripper_Resource where Deskripsi='RS B'").Rows(0)(0), dg.Rows(2).Cells("ResourceID").Value)
+                   ' An edited row turns pink and Ctrl+S updates it.
+                   Type(dg, 0, "RS A1")
+                   Assert.Equal(Color.Pink, dg.Rows(0).DefaultCellStyle.BackColor)
+                   Key(list, Keys.Control Or Keys.S)
+                   Assert.Equal({"RS A1", "RS C", "RS B"}, Saved())
+                   Assert.Empty(Messages)
+                   ' Whole rows selected and Del delete them after the question.
+                   dg.ClearSelection()
+                   dg.Rows(1).Selected = True
+                   Reply("No")
+                   Key(dg, Keys.Delete)
+                   Assert.Equal({"RS A1", "RS C", "RS B"}, Saved())
+                   list.btRefresh.PerformClick()
+                   dg.ClearSelection()
+                   dg.Rows(2).Selected = True
+                   Reply("Yes")
+                   Key(dg, Keys.Delete)
+                   Assert.Equal({"RS A1", "RS B"}, Saved())
+                   Assert.Equal({"Apakah anda yakin menghapus?", "Apakah anda yakin menghapus?"}, Messages)
+                   Query("Ripper", "insert into Ripper_Resource (Deskripsi) values ('RS D')")
+                   list.btRefresh.PerformClick()
+                   Assert.Equal({"RS A1", "RS B", "RS D"}, dg.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("Deskripsi").Value.ToString))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FindMovesToTheNextMatchAndOffersToWrap()
+        Ui.Run(Sub()
+                   Dim main As MainPage = Start("SPILLAGE FEEDER", prepare:=Sub() Query("Ripper", "insert into Ripper_TipeCF (Deskripsi, CF) values ('Kering', 'CF-01') insert into Ripper_TipeCF (Deskripsi, CF) values ('Basah', 'CF-02') insert into Ripper_TipeCF (Deskripsi, CF) values ('Kering 2', 'CF-03')"))
+                   AnswerPassword("ripper")
+                   main.btTipeCF.PerformClick()
+                   Dim list As List = Application.OpenForms.OfType(Of List).Single
+                   Assert.Equal("Tipe CF", list.DG.Columns("Deskripsi").HeaderText)
+                   list.DG.CurrentCell = list.DG.Rows(0).Cells("Deskripsi")
+                   Key(list.DG, Keys.Control Or Keys.F)
+                   Dim find As Find = Application.OpenForms.OfType(Of Find).Single
+                   find.TextBox1.Text = "kering"
+                   find.Button1.PerformClick()
+                   Assert.Equal(1, list.DG.CurrentCellAddress.Y)
+                   find.Button1.PerformClick()
+                   Assert.Equal(2, list.DG.CurrentCellAddress.Y)
+                   Reply("Yes")
+                   find.Button1.PerformClick()
+                   Assert.Equal(1, list.DG.CurrentCellAddress.Y)
+                   Assert.Equal({"Sudah mencapai akhir tabel, apakah ingin mengulang dari awal?"}, Messages)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddingProdDescAgainReportsTheSqlError()
+        Ui.Run(Sub()
+                   Dim main As MainPage = Start("SAPON")
+                   Dim err As SqlException = Assert.Throws(Of SqlException)(Sub() main.Button5.PerformClick())
+                   Assert.Contains("ProdDesc", err.Message)
+                   Assert.Empty(Messages)
+               End Sub)
+    End Sub
+End Class
