@@ -2,7 +2,7 @@
 ' machine, so this small TDS 7.4 listener on 127.0.0.1 takes the logins, SQL batches and
 ' sp_executesql calls that the real SqlClient sends, and hands every statement on to SQLite: one
 ' data file per database name, created from the schema file of that name (<Database>.sql beside
-' this program) when missing. Results go back as typed columns, SQLite errors as SQL errors.
+' this program) when missing or empty. Results go back as typed columns, SQLite errors as SQL errors.
 ' No sign-in check: every login is accepted. Start: mono SqlServer.exe [port] [data folder]
 Imports System.Data.SQLite
 Imports System.Globalization
@@ -157,11 +157,13 @@ Public Class TdsSession
         SyncLock DatabaseLocks
             If Not DatabaseLocks.ContainsKey(name) Then DatabaseLocks(name) = New Object
             dbLock = DatabaseLocks(name)
-            Dim file As String = Path.Combine(DataFolder, name & ".s3db")
-            Dim isNew As Boolean = Not IO.File.Exists(file)
-            db = New SQLiteConnection("Data Source=" & file & ";Version=3;")
+            db = New SQLiteConnection("Data Source=" & Path.Combine(DataFolder, name & ".s3db") & ";Version=3;")
             db.Open()
             Dim schema As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name & ".sql")
+            Dim isNew As Boolean
+            Using cmd As New SQLiteCommand("select count(*) from sqlite_master", db)
+                isNew = CLng(cmd.ExecuteScalar()) = 0
+            End Using
             If isNew AndAlso IO.File.Exists(schema) Then
                 Using cmd As New SQLiteCommand(IO.File.ReadAllText(schema), db)
                     cmd.ExecuteNonQuery()
