@@ -14,27 +14,19 @@ Public Class ModeTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub CigaretteRejectListsEachRejectTypeOnce()
-        Ui.Run(Sub()
-                   Dim main As MainPage = Start("CIGARETTE REJECT", prepare:=AddressOf PrepareLists)
-                   Assert.Equal("CIGARETTE REJECT", main.btMode.Text)
-                   Assert.Equal({"Filter"}, main.txTipe.Items.Cast(Of String))
-                   Assert.False(main.txTipe.Enabled)
-                   Assert.Equal("Tipe RS", main.lbTipe.Text)
-               End Sub)
-    End Sub
-
-    ''' <summary>What each mode shows: chooser, link-up, FA code, PO/batch, tare, cut filler, type list, resource.</summary>
+    ''' <summary>
+    ''' What each mode shows: chooser, link-up, FA code, PO/batch, tare, cut filler, type list (each
+    ''' type once, "off" where it is disabled) and resource.
+    ''' </summary>
     <Theory>
     <InlineData("SAPON", "-|LU|-|-|-|-|-|-")>
-    <InlineData("CIGARETTE REJECT", "Choose Cig|LU|FA|PO Number|-|-|Tipe RS:Filter|RS")>
+    <InlineData("CIGARETTE REJECT", "Choose Cig|LU|FA|PO Number|-|-|Tipe RS:Filter off|RS")>
     <InlineData("CF KURASAN", "Choose CF|LU|-|Batch|tare 3|-|Tipe:LES,NON LES|-")>
-    <InlineData("RETURN AYAKAN", "Choose Cig|LU|FA|-|tare 2|CF|Tipe RS:Filter|-")>
+    <InlineData("RETURN AYAKAN", "Choose Cig|LU|FA|-|tare 2|CF|Tipe RS:Filter off|-")>
     <InlineData("MAKER", "Choose Cig|LU|-|Batch|-|-|Tipe:LES,NON LES|-")>
     <InlineData("OUTPUT", "Choose Cig|-|-|Batch|-|-|Tipe:LES,NON LES|-")>
     <InlineData("PACKER", "Choose Cig|LU|-|Batch|-|-|Tipe:LES,NON LES|-")>
-    <InlineData("SPILLAGE FEEDER", "Choose CF|LU|-|Batch|-|-|Tipe CF:Kering|-")>
+    <InlineData("SPILLAGE FEEDER", "Choose CF|LU|-|Batch|-|-|Tipe CF:Kering off|-")>
     <InlineData("WINNOWER", "-|LU|-|-|-|-|-|-")>
     Public Sub EachModeShowsItsFields(ByVal mode As String, ByVal expected As String)
         Ui.Run(Sub()
@@ -46,7 +38,7 @@ Public Class ModeTests
                        If(m.txPONumber.Visible, m.lbPONumber.Text, "-"),
                        If(m.txPengurang.Visible, "tare " & m.txPengurang.Text, "-"),
                        If(m.txCutFiller.Visible, "CF", "-"),
-                       If(m.txTipe.Visible, m.lbTipe.Text & ":" & String.Join(",", m.txTipe.Items.Cast(Of String)), "-"),
+                       If(m.txTipe.Visible, m.lbTipe.Text & ":" & String.Join(",", m.txTipe.Items.Cast(Of String)) & If(m.txTipe.Enabled, "", " off"), "-"),
                        If(m.txResource.Visible, "RS", "-")})
                    Assert.Equal(expected, shown)
                    Assert.Equal(mode, m.btMode.Text)
