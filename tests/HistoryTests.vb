@@ -99,7 +99,7 @@ Public Class HistoryTests
         Ui.Run(Sub()
                    Dim main As MainPage = Start("CIGARETTE REJECT", prepare:=Sub() Weighing("LI01", "CIGARETTE REJECT, Filter", "02 Dec 2026 10:00:00", "2"))
                    main.CheckBox1.Checked = True
-                   File.WriteAllText(Path.Combine(WorkDir, "PrinterConfig.xml"), "<NewDataSet><Table1><Column1>PDF</Column1></Table1></NewDataSet>")
+                   UsePdfPrinter()
                    Dim hist As History = OpenHistory(main, "LI01", New DateTime(2026, 12, 2), New DateTime(2026, 12, 2))
                    hist.DataGridView1.CurrentCell = hist.DataGridView1.Rows(0).Cells("LinkUp")
                    Answer(Of PrintPreviewDialog)(Sub(p) p.Close())

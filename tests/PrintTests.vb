@@ -7,10 +7,6 @@ Imports System.Reflection
 Public Class PrintTests
     Private Shared ReadOnly PdfFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
 
-    Private Shared Sub UsePdfPrinter()
-        File.WriteAllText(Path.Combine(WorkDir, "PrinterConfig.xml"), "<NewDataSet><Table1><Column1>PDF</Column1></Table1></NewDataSet>")
-    End Sub
-
     Private Shared Function Counter(ByVal main As MainPage) As Integer
         Return CInt(GetType(MainPage).GetField("counter", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main))
     End Function
@@ -37,8 +33,7 @@ Public Class PrintTests
         Ui.Run(Sub()
                    Dim main As MainPage = Start("SAPON", prepare:=Sub()
                                                                      UsePdfPrinter()
-                                                                     File.WriteAllText(Path.Combine(WorkDir, "scale.txt"), "12.5")
-                                                                     Helper("socat", "PTY,link=" & WorkDir & "/COM1,raw,echo=0 ""EXEC:mono " & StubProgram("Scale") & " " & WorkDir & "/scale.txt""", Path.Combine(WorkDir, "COM1"))
+                                                                     ScaleStandIn("12.5")
                                                                  End Sub)
                    Assert.True(Pump(Function() main.txGrossWeight.Text = "12.50"), "no weight from the scale")
                    main.txLinkUp.Text = "LI01"

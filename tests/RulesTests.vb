@@ -44,7 +44,7 @@ Public Class RulesTests
                    File.WriteAllText("Config.xml", File.ReadAllText("Config.xml").Replace("<LebarPage>400<", "<LebarPage>420<").Replace("<TinggiPage>600<", "<TinggiPage>610<"))
                    Dim main As New MainPage
                    main.RefreshPage()
-                   File.WriteAllText("PrinterConfig.xml", "<NewDataSet><Table1><Column1>PDF</Column1></Table1></NewDataSet>")
+                   UsePdfPrinter()
                    main.CheckBox1.Checked = True
                    Answer(Of PrintPreviewDialog)(Sub(p) p.Close())
                    main.Print()

@@ -7,11 +7,6 @@ Imports System.IO
 ''' </summary>
 <Collection("Station")>
 Public Class WeightTests
-    Private Shared Sub ScaleStandIn(ByVal reading As String)
-        File.WriteAllText(Path.Combine(WorkDir, "scale.txt"), reading)
-        Helper("socat", "PTY,link=" & WorkDir & "/COM1,raw,echo=0 ""EXEC:mono " & StubProgram("Scale") & " " & WorkDir & "/scale.txt""", Path.Combine(WorkDir, "COM1"))
-    End Sub
-
     Private Shared Function Shows(ByVal main As MainPage, ByVal weight As String, Optional ByVal timeoutMs As Integer = 10000) As Boolean
         Return Pump(Function() main.txGrossWeight.Text = weight, timeoutMs)
     End Function

@@ -91,6 +91,17 @@ Public Module Station
         Answer(Of QuanoRia.Mode)(Sub(m) FindControls(Of Button)(m).Find(Function(b) b.Text = mode).PerformClick())
     End Sub
 
+    ''' <summary>The scale stand-in on COM1 of the working folder, reading its weight from scale.txt there.</summary>
+    Public Sub ScaleStandIn(ByVal reading As String)
+        File.WriteAllText(Path.Combine(WorkDir, "scale.txt"), reading)
+        Helper("socat", "PTY,link=" & WorkDir & "/COM1,raw,echo=0 ""EXEC:mono " & StubProgram("Scale") & " " & WorkDir & "/scale.txt""", Path.Combine(WorkDir, "COM1"))
+    End Sub
+
+    ''' <summary>PrinterConfig.xml as Set Printer writes it, naming the cups-pdf queue.</summary>
+    Public Sub UsePdfPrinter()
+        File.WriteAllText(Path.Combine(WorkDir, "PrinterConfig.xml"), "<NewDataSet><Table1><Column1>PDF</Column1></Table1></NewDataSet>")
+    End Sub
+
     ''' <summary>Runs a helper program (socat) for the length of one test.</summary>
     Public Sub Helper(ByVal file As String, ByVal args As String, ByVal waitFor As String)
         helpers.Add(Process.Start(New ProcessStartInfo(file, args) With {.UseShellExecute = False}))
