@@ -132,9 +132,8 @@ Public Class Mode
         MainPg.txTipe.Visible = True
         MainPg.txTipe.Items.Clear()
 
-        ' The reject type list is filled but left disabled. The Sapon, CF Kurasan and Winnower
-        ' handlers set Enabled back to True; Maker, Output and Packer leave it as the previous
-        ' mode set it.
+        ' The reject type list is filled but left disabled. The modes with the LES/NON LES list,
+        ' and those that hide the list, set Enabled back to True.
         MainPg.txTipe.Enabled = False
 
         ' Fill opens and closes sql_conn itself if it is closed, and leaves it open if it was
@@ -328,12 +327,17 @@ Public Class Mode
     End Sub
 
     ''' <summary>
-    ''' Handles "MAKER". It shows the link-up fields (Label3, Button2, txLinkUp). It does not touch
-    ''' btSet, txPengurang, btTipeCF or btCigRejectTipe, so those keep the previous mode's state.
+    ''' Handles "MAKER". It shows the link-up fields (Label3, Button2, txLinkUp) and hides the tare
+    ''' and the type list buttons of the previous mode.
     ''' </summary>
     Private Sub btMaker_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btMaker.Click
 
         OK = True
+
+        MainPg.btSet.Hide()
+        MainPg.txPengurang.Hide()
+        MainPg.btTipeCF.Visible = False
+        MainPg.btCigRejectTipe.Visible = False
 
         ' Button2 here is MainPage's own control, not this form's Button2.
         MainPg.Label3.Visible = True
@@ -379,6 +383,7 @@ Public Class Mode
         MainPg.txTipe.Items.Clear()
         MainPg.txTipe.Items.Add("LES")
         MainPg.txTipe.Items.Add("NON LES")
+        MainPg.txTipe.Enabled = True
 
         MainPg.lbCutFillerCode.Visible = False
         MainPg.lbRipperShortCode.Visible = False
@@ -401,6 +406,11 @@ Public Class Mode
     Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         OK = True
+
+        MainPg.btSet.Hide()
+        MainPg.txPengurang.Hide()
+        MainPg.btTipeCF.Visible = False
+        MainPg.btCigRejectTipe.Visible = False
 
         MainPg.Label3.Visible = False
         MainPg.Button2.Visible = False
@@ -444,6 +454,7 @@ Public Class Mode
         MainPg.txTipe.Items.Clear()
         MainPg.txTipe.Items.Add("LES")
         MainPg.txTipe.Items.Add("NON LES")
+        MainPg.txTipe.Enabled = True
 
         MainPg.lbCutFillerCode.Visible = False
         MainPg.lbRipperShortCode.Visible = False
@@ -460,12 +471,16 @@ Public Class Mode
     End Sub
 
     ''' <summary>
-    ''' Handles this form's Button3, captioned "PACKER". It matches Maker, but txTipe's items are
-    ''' neither cleared nor refilled.
+    ''' Handles this form's Button3, captioned "PACKER". It matches Maker.
     ''' </summary>
     Private Sub Button3_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
         OK = True
+
+        MainPg.btSet.Hide()
+        MainPg.txPengurang.Hide()
+        MainPg.btTipeCF.Visible = False
+        MainPg.btCigRejectTipe.Visible = False
 
         MainPg.Label3.Visible = True
         MainPg.Button2.Visible = True
@@ -502,11 +517,13 @@ Public Class Mode
 
         MainPg.ckRealTime.Checked = True
 
-        ' txTipe keeps whatever items and Enabled state the previous mode left.
         MainPg.lbTipe.Visible = True
         MainPg.lbTipe.Text = "Tipe"
         MainPg.txTipe.Visible = True
-
+        MainPg.txTipe.Items.Clear()
+        MainPg.txTipe.Items.Add("LES")
+        MainPg.txTipe.Items.Add("NON LES")
+        MainPg.txTipe.Enabled = True
 
         MainPg.lbCutFillerCode.Visible = False
         MainPg.lbRipperShortCode.Visible = False

@@ -31,17 +31,36 @@ Public Class ModeTests
     Public Sub EachModeShowsItsFields(ByVal mode As String, ByVal expected As String)
         Ui.Run(Sub()
                    Dim m As MainPage = Start(mode, prepare:=AddressOf PrepareLists)
-                   Dim shown As String = String.Join("|", {
-                       If(m.btChooseCode.Visible, m.btChooseCode.Text, "-"),
-                       If(m.txLinkUp.Visible, "LU", "-"),
-                       If(m.txFACode.Visible, "FA", "-"),
-                       If(m.txPONumber.Visible, m.lbPONumber.Text, "-"),
-                       If(m.txPengurang.Visible, "tare " & m.txPengurang.Text, "-"),
-                       If(m.txCutFiller.Visible, "CF", "-"),
-                       If(m.txTipe.Visible, m.lbTipe.Text & ":" & String.Join(",", m.txTipe.Items.Cast(Of String)) & If(m.txTipe.Enabled, "", " off"), "-"),
-                       If(m.txResource.Visible, "RS", "-")})
-                   Assert.Equal(expected, shown)
+                   Assert.Equal(expected, Shown(m))
                    Assert.Equal(mode, m.btMode.Text)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' A mode picked after another one that disabled the type list sets its own list, enabled.
+    ''' </summary>
+    <Theory>
+    <InlineData("CIGARETTE REJECT", "PACKER", "Choose Cig|LU|-|Batch|-|-|Tipe:LES,NON LES|-")>
+    <InlineData("SPILLAGE FEEDER", "MAKER", "Choose Cig|LU|-|Batch|-|-|Tipe:LES,NON LES|-")>
+    <InlineData("RETURN AYAKAN", "OUTPUT", "Choose Cig|-|-|Batch|-|-|Tipe:LES,NON LES|-")>
+    Public Sub ModePickedAfterAnotherSetsItsOwnTypeList(ByVal before As String, ByVal mode As String, ByVal expected As String)
+        Ui.Run(Sub()
+                   Dim m As MainPage = Start(before, prepare:=AddressOf PrepareLists)
+                   PickMode(mode)
+                   m.btMode.PerformClick()
+                   Assert.Equal(expected, Shown(m))
+               End Sub)
+    End Sub
+
+    Private Shared Function Shown(ByVal m As MainPage) As String
+        Return String.Join("|", {
+            If(m.btChooseCode.Visible, m.btChooseCode.Text, "-"),
+            If(m.txLinkUp.Visible, "LU", "-"),
+            If(m.txFACode.Visible, "FA", "-"),
+            If(m.txPONumber.Visible, m.lbPONumber.Text, "-"),
+            If(m.txPengurang.Visible, "tare " & m.txPengurang.Text, "-"),
+            If(m.txCutFiller.Visible, "CF", "-"),
+            If(m.txTipe.Visible, m.lbTipe.Text & ":" & String.Join(",", m.txTipe.Items.Cast(Of String)) & If(m.txTipe.Enabled, "", " off"), "-"),
+            If(m.txResource.Visible, "RS", "-")})
+    End Function
 End Class
