@@ -193,7 +193,7 @@ Public Class DataGridViewLib
             For i As Int16 = 1 To input.Length + 1
                 If i = input.Length + 1 Or Mid(input, i, 1) = SeparatedChar Then
                     If NoSharp And Mid(input, xx, i - xx).Contains("#") Then
-
+                        xx = i + 1
                     Else
                         Dim DR As DataRow = DS.Tables(0).NewRow
                         DR(0) = Mid(input, xx, i - xx)

@@ -88,6 +88,7 @@ Public Class MainPage
                 If i = input.Length + 1 Or Mid(input, i, 1) = SeparatedChar Then
                     ' With NoSharp set, a field containing "#" is not added.
                     If NoSharp And Mid(input, startpoint, i - startpoint).Contains("#") Then
+                        startpoint = i + 1
                         Continue For
                     End If
                     Dim dr As DataRow = BreakdownFilter.Tables(0).NewRow()

@@ -10,6 +10,9 @@ Public Class RulesTests
                    Assert.Equal({"a", "b", "", "c"}, main.BreakdownFilter("a,b,,c").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0)))
                    Assert.Equal(0, main.BreakdownFilter(Nothing).Tables(0).Rows.Count)
                    Assert.Equal({"x", "y"}, main.BreakdownFilter("x" & vbCr & "y", vbCr).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0)))
+                   ' With NoSharp a field holding "#" is left out, and the next field starts after it.
+                   Assert.Equal({"a", "c"}, main.BreakdownFilter("a,#b,c", ",", True).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0)))
+                   Assert.Equal({"a", "c"}, New DataGridViewLib().BreakdownFilter("a,#b,c", ",", True).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0)))
                End Sub)
     End Sub
 
