@@ -157,7 +157,7 @@ Public Class DataGridViewLib
                 ' Only the deepest level of this name is stretched, toward MaxRow, so columns with
                 ' fewer levels still reach down.
                 If x = DS.Tables(0).Rows.Count Then
-                    For y As Int16 = x To MaxRow
+                    For y As Int16 = x + 1 To MaxRow
                         rowheightA += rowHeight(y)
                     Next
                 End If
@@ -312,11 +312,11 @@ Public Class DataGridViewLib
                 Dim crX As Int16 = dg.CurrentCellAddress.Y
                 If crX > -1 Then
                     If JobMode Then
-                        If dg.Item("Department", crX).Value.ToString = "Purchasing" Or Not dg.Columns(dg.CurrentCellAddress.X).Name = "Description" Then
-                            ShowList(dg.CurrentCell.Value.ToString)
+                        If Convert.ToString(dg.Item("Department", crX).Value) = "Purchasing" Or Not dg.Columns(dg.CurrentCellAddress.X).Name = "Description" Then
+                            ShowList(Convert.ToString(dg.CurrentCell.Value))
                         End If
                     Else
-                        ShowList(dg.CurrentCell.Value.ToString)
+                        ShowList(Convert.ToString(dg.CurrentCell.Value))
                     End If
                 End If
             End If
@@ -379,7 +379,7 @@ Public Class DataGridViewLib
                             DT = CDate(out)
                             ' Time-only text such as "08:30" converts to year 1, so it is put on
                             ' 2016/01/01 keeping its time.
-                            If DT.Year < 2000 Then DT = CDate("2016/01/01 " & DT.ToString("HH:mm:ss"))
+                            If DT.Year = 1 Then DT = CDate("2016/01/01 " & DT.ToString("HH:mm:ss"))
                             mydg.Item(posX, posY).Value = DT
                         Catch ex As Exception
 
@@ -489,9 +489,10 @@ Public Class DataGridViewLib
                     Case 9
                         InsertValueIntoCell(dg, SX, SY, vs2)
                         ' Tab moves to the next visible column and stays put at the last column.
+                        ' Past the last visible column the values are dropped.
                         If SX < dg.Columns.Count - 1 Then
                             SX = SX + 1
-                            Do Until dg.Columns(SX).Visible
+                            Do Until SX = dg.Columns.Count OrElse dg.Columns(SX).Visible
                                 SX = SX + 1
                             Loop
                         End If
@@ -758,7 +759,7 @@ Public Class DataGridViewLib
                             ' #FILTER# and #TEXTBOXNAME# tokens may be written in any case. The
                             ' inserted values keep their case, with quotes doubled.
                             Dim SQL As String = strSQL(i).ToUpper.Replace("#FILTER#", Replace(dg.Item(e.ColumnIndex, e.RowIndex).Value.ToString, "'", "''"))
-                            Dim gj As Form = CType(mainform.Parent, Form)
+                            Dim gj As Form = mainform.FindForm
                             For Each ctrl As Object In gj.Controls
                                 If TypeOf ctrl Is TextBox Then
                                     Dim brd As TextBox = CType(ctrl, TextBox)
@@ -867,12 +868,12 @@ Public Class DataGridViewLib
     ''' pixel width, so the default of 100 gives 100 pixels.
     ''' </summary>
     Public Sub SetHeader(ByVal dg As DataGridView, ByVal colwidth As Integer, ByVal StartX As Int16, ByVal StartY As Int16, Optional ByVal DefaultRow As Int16 = 10, Optional ByVal KolomRata As Boolean = False, Optional ByVal PersenRata As Int16 = 100, Optional ByVal AutoSetWidth As Boolean = True, Optional ByVal NoAddOnHeader As Boolean = False)
-        For Each ctrl As Object In MainPanel.Controls
+        For Each ctrl As Object In MainPanel.Controls.Cast(Of Control).ToList
             If TypeOf ctrl Is TextBox Then
                 MainPanel.Controls.Remove(ctrl)
             End If
         Next
-        For Each ctrl As Object In mainform.Controls
+        For Each ctrl As Object In mainform.Controls.Cast(Of Control).ToList
             If TypeOf ctrl Is TextBox Then
                 mainform.Controls.Remove(ctrl)
             End If
@@ -944,12 +945,15 @@ Public Class DataGridViewLib
         dg.ColumnHeadersVisible = False
         Dim MaxRow As Int16 = GetMax(dg)
         Dim FirstRun As Boolean = True
-        For Each ctrl As Object In panelTotal.Controls
+        ' Counted again from the scaled widths, for the header panel.
+        CountWidth = 0
+        If dg.RowHeadersVisible Then CountWidth += dg.RowHeadersWidth
+        For Each ctrl As Object In panelTotal.Controls.Cast(Of Control).ToList
             If TypeOf ctrl Is TextBox Then
                 panelTotal.Controls.Remove(ctrl)
             End If
         Next
-        For Each ctrl As Object In panelTotalFreeze.Controls
+        For Each ctrl As Object In panelTotalFreeze.Controls.Cast(Of Control).ToList
             If TypeOf ctrl Is TextBox Then
                 panelTotalFreeze.Controls.Remove(ctrl)
             End If
@@ -984,7 +988,9 @@ Public Class DataGridViewLib
                     ' name, so a total shows only where both are the same.
                     If dg.Columns(i - 1).HeaderText = searX Then
                         Dim ctrlTotalss As New TextBox
-                        If Not NoAddOnHeader Then
+                        ' In standard-header mode ResetHeader passes NoAddOnHeader, and the totals
+                        ' removed above are added again.
+                        If Not NoAddOnHeader Or StandardHeader Then
                             panelTotal.Controls.Add(ctrlTotalss)
                             With ctrlTotalss
                                 .Name = "tx" & className : .Font = subtotalfont
@@ -1050,6 +1056,10 @@ Public Class DataGridViewLib
     Private WithEvents txtNumeric As New DataGridViewTextBoxEditingControl
     Private Sub dg_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
         txtNumeric = CType(e.Control, DataGridViewTextBoxEditingControl)
+        ' The grid shows the same editing control again for every cell, so the handlers are taken
+        ' off before they are added.
+        RemoveHandler txtNumeric.TextChanged, AddressOf txtNumeric_TextChanged
+        RemoveHandler txtNumeric.KeyPress, AddressOf txtNumeric_KeyPress
         AddHandler txtNumeric.TextChanged, AddressOf txtNumeric_TextChanged
         AddHandler txtNumeric.KeyPress, AddressOf txtNumeric_KeyPress
 
@@ -1083,7 +1093,7 @@ Public Class DataGridViewLib
                 If sqlall.Contains("#TX") Then
 
 
-                    Dim curr As Form = CType(mainform.Parent, Form)
+                    Dim curr As Form = mainform.FindForm
                     For Each ctrl As Object In curr.Controls
                         If TypeOf ctrl Is TextBox Then
                             Dim brd As TextBox = CType(ctrl, TextBox)

@@ -117,7 +117,7 @@ Public Class List
             Case "System.DateTime"
                 Try
                     Dim dt As DateTime = CDate(out)
-                    If dt.Year < 2000 Then
+                    If dt.Year = 1 Then
                         dt = CDate("2016/01/01 " + dt.ToString("HH:mm:ss"))
                     End If
                     mydg.Item(posX, posY).Value = dt

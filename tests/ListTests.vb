@@ -83,6 +83,54 @@ Public Class ListTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' DataGridViewLib on a panel inside a group box: typed lookup text is resolved through its
+    ''' query, rebuilt headers and totals take the old boxes' places, and pasted dates and tabbed
+    ''' values keep to the grid.
+    ''' </summary>
+    <Fact>
+    Public Sub GridInAContainerLooksUpRebuildsItsBoxesAndTakesPastes()
+        Ui.Run(Sub()
+                   Start("SAPON", prepare:=Sub() Query("Ripper", "insert into Ripper_Resource (Deskripsi) values ('RS A')"))
+                   Dim form As New Form With {.Width = 900, .Height = 600}
+                   Dim box As New GroupBox With {.Width = 850, .Height = 550}
+                   Dim panel As New Panel With {.Width = 800, .Height = 500}
+                   box.Controls.Add(panel)
+                   form.Controls.Add(box)
+                   form.Show()
+                   Dim table As New DataTable
+                   table.Columns.Add("Resource")
+                   table.Columns.Add("Berat", GetType(Decimal))
+                   table.Columns.Add("Tanggal", GetType(DateTime))
+                   table.Columns.Add("Kode")
+                   Dim grid As New DataGridViewLib
+                   grid.InsertRowHeight(30)
+                   grid.InsertSubTotal("Berat")
+                   grid.InsertQuery(100, 200, "Resource", "select Deskripsi from Ripper_Resource where deskripsi like '%#FILTER#%'")
+                   Dim dg As DataGridView = grid.CreateDatagrid(panel, table, 45, 0, 0)
+                   dg.Columns("Kode").Visible = False
+                   grid.SetHeader(dg, 45, 0, 0)
+                   dg.Item("Resource", 0).Value = "rs a"
+                   Assert.Equal("RS A", dg.Item("Resource", 0).Value)
+                   Dim headers As Panel = panel.Controls.OfType(Of Panel).First(Function(p) p IsNot grid.panelTotal AndAlso p IsNot grid.panelTotalFreeze)
+                   grid.ResetHeader()
+                   Assert.Equal({"Berat", "Resource", "Tanggal"}, headers.Controls.OfType(Of TextBox).Select(Function(t) t.Text).OrderBy(Function(t) t))
+                   grid.StandardHeader = True
+                   grid.SetHeader(dg, 45, 0, 0)
+                   grid.ResetHeader()
+                   Assert.Equal({"txBerat"}, grid.panelTotal.Controls.OfType(Of TextBox).Select(Function(t) t.Name))
+                   grid.InsertValueIntoCell(dg, 2, 0, "15 Mar 1995")
+                   Assert.Equal(New DateTime(1995, 3, 15), dg.Item(2, 0).Value)
+                   grid.InsertValueIntoCell(dg, 2, 0, "08:30")
+                   Assert.Equal(New DateTime(2016, 1, 1, 8, 30, 0), dg.Item(2, 0).Value)
+                   ' A tabbed value past the last visible column is dropped.
+                   Clipboard.SetText("7" & vbTab & "15 Mar 2026" & vbTab & "x" & vbCrLf)
+                   dg.CurrentCell = dg.Rows(1).Cells("Berat")
+                   GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dg, {New KeyPressEventArgs(ChrW(22))})
+                   Assert.Equal({7D, New DateTime(2026, 3, 15), DBNull.Value}, {dg.Item(1, 1).Value, dg.Item(2, 1).Value, dg.Item(3, 1).Value})
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub AddingProdDescAgainReportsTheSqlError()
         Ui.Run(Sub()
