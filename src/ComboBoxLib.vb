@@ -58,7 +58,7 @@ Public Class ComboBoxLib
         If txMain.Text = "" Then
             strShowList = strShowList.ToUpper.Replace("SELECT ", "SELECT top 50 ")
         End If
-        Dim formx As Form = txMain.Parent
+        Dim formx As Form = txMain.FindForm
         Dim txt As TextBox
         For Each xkom In formx.Controls
             If TypeOf xkom Is TextBox Then
@@ -72,6 +72,8 @@ Public Class ComboBoxLib
             da.Fill(dsLst)
         Catch ex As Exception
             MsgBox(ex.Message)
+            lstMain.Hide()
+            Exit Sub
         End Try
         lstMain.Items.Clear()
         For i As Integer = 1 To dsLst.Tables(0).Rows.Count
@@ -81,12 +83,14 @@ Public Class ComboBoxLib
                 lstMain.Items.Add(dsLst.Tables(0).Rows(i - 1)("Deskripsi"))
             End If
         Next
-        If txMain.Bottom + lstMain.Height > formx.Bottom Then
-            lstMain.Top = txMain.Top - lstMain.Height
+        ' The list sits on eform, so the text box's place is taken in eform's client coordinates.
+        Dim pos As Point = eform.PointToClient(txMain.Parent.PointToScreen(txMain.Location))
+        If pos.Y + txMain.Height + lstMain.Height > eform.ClientSize.Height Then
+            lstMain.Top = pos.Y - lstMain.Height
         Else
-            lstMain.Top = txMain.Bottom
+            lstMain.Top = pos.Y + txMain.Height
         End If
-        lstMain.Left = txMain.Left
+        lstMain.Left = pos.X
         lstMain.BringToFront()
         lstMain.Show()
     End Sub

@@ -19,15 +19,19 @@ Public Class PartsTests
                    ClearTables()
                    Query("Ripper", String.Join(" ", Enumerable.Range(1, 51).Select(Function(i) "insert into Ripper_Resource (Deskripsi) values ('RS " & i.ToString("00") & "')")))
                    Dim form As New Form
-                   Dim txName As New TextBox With {.Name = "txName"}
-                   Dim txOther As New TextBox With {.Name = "txOther", .Top = 30, .Text = "RS"}
-                   form.Controls.AddRange({txName, txOther})
+                   Dim txName As New TextBox With {.Name = "txName", .Left = 5, .Top = 10}
+                   Dim txOther As New TextBox With {.Name = "txOther", .Text = "RS"}
+                   Dim box As New Panel With {.Left = 20, .Top = 30, .Height = 40}
+                   box.Controls.Add(txName)
+                   form.Controls.AddRange({box, txOther})
                    form.Show()
                    Dim cb As New ComboBoxLib
                    cb.sql_conn = New SqlConnection(Connection("Ripper"))
                    cb.CreateCombobox(form, txName, "select Deskripsi from Ripper_Resource where deskripsi like '%#FILTER#%' and deskripsi like '#TXOTHER#%' order by deskripsi", 200)
                    cb.ShowList()
                    Assert.Equal(50, cb.lstMain.Items.Count)
+                   ' The text box sits in a panel; the list opens right under it.
+                   Assert.Equal(New Point(25, 40 + txName.Height), cb.lstMain.Location)
                    txName.Text = "4"
                    Assert.Equal(14, cb.lstMain.Items.Count)
                    cb.lstMain.SelectedIndex = 1
@@ -45,6 +49,11 @@ Public Class PartsTests
                    txName.Text = "zz"
                    cb.hidelist()
                    Assert.Equal("zz", txName.Text)
+                   ' A query that fails is shown, and the list stays closed.
+                   cb.strSql = "select Deskripsi from Ripper_NoTable"
+                   cb.ShowList()
+                   Assert.Single(Messages)
+                   Assert.False(cb.lstMain.Visible)
                End Sub)
     End Sub
 
