@@ -15,14 +15,18 @@ Public Class History
         ' ripper_deletehistory and hidden here by the left join plus "d.historyid is null". The
         ' end date is moved one day ahead and compared with "<" so the whole last day is included,
         ' e.g. picking 05 Mar gives barcodedate < 06 Mar. An empty LU gives like '%%', which
-        ' matches every row with a non-null linkup.
-        Dim da As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter("select p.* from ripper_ripperweigher p left join ripper_deletehistory d on p.ripperweigherid=d.historyid and d.modelu=0 where linkup like '%' + @lu + '%' and d.historyid is null and barcodedate>='" & dtDari.Value.ToString("dd MMM yyyy") & "' and barcodedate<'" & dtHingga.Value.AddDays(1).ToString("dd MMM yyyy") & "' order by barcodedate", sql_conn)
+        ' matches every row with a non-null linkup. The dates go as parameters, without their time.
+        Dim da As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter("select p.* from ripper_ripperweigher p left join ripper_deletehistory d on p.ripperweigherid=d.historyid and d.modelu=0 where linkup like '%' + @lu + '%' and d.historyid is null and barcodedate>=@dari and barcodedate<@hingga order by barcodedate", sql_conn)
         da.SelectCommand.Parameters.AddWithValue("@lu", txLU.Text)
+        da.SelectCommand.Parameters.AddWithValue("@dari", dtDari.Value.Date)
+        da.SelectCommand.Parameters.AddWithValue("@hingga", dtHingga.Value.AddDays(1).Date)
         If modeLU Then
             ' In LU mode the query reads ripper_cigweigher and matches delete rows with modelu=1.
             ' This keeps its ids apart from ripperweigher ids that share the same history table.
-            da = New SqlClient.SqlDataAdapter("select p.* from ripper_cigweigher p left join ripper_deletehistory d on p.cigweigherid=d.historyid and d.modelu=1 where linkup like '%' + @lu + '%' and d.historyid is null and  tipe like @tipe + '%' and rtc>='" & dtDari.Value.ToString("dd MMM yyyy") & "' and rtc<'" & dtHingga.Value.AddDays(1).ToString("dd MMM yyyy") & "' order by rtc", sql_conn)
+            da = New SqlClient.SqlDataAdapter("select p.* from ripper_cigweigher p left join ripper_deletehistory d on p.cigweigherid=d.historyid and d.modelu=1 where linkup like '%' + @lu + '%' and d.historyid is null and  tipe like @tipe + '%' and rtc>=@dari and rtc<@hingga order by rtc", sql_conn)
             da.SelectCommand.Parameters.AddWithValue("@lu", txLU.Text)
+            da.SelectCommand.Parameters.AddWithValue("@dari", dtDari.Value.Date)
+            da.SelectCommand.Parameters.AddWithValue("@hingga", dtHingga.Value.AddDays(1).Date)
             ' Tipe is a prefix filter, so an empty Tipe matches every tipe.
             da.SelectCommand.Parameters.AddWithValue("@tipe", If(Tipe, ""))
         End If
@@ -76,8 +80,8 @@ Public Class History
     ''' <summary>
     ''' Each character is written as one byte XORed with var; the default 0 leaves the text
     ''' unchanged. The header is written only in Create mode, so other modes add rows only. The
-    ''' result is False when the file cannot be opened or the grid is empty, and True after all rows
-    ''' are written.
+    ''' result is False when the file cannot be opened, which is shown, or the grid is empty, and
+    ''' True after all rows are written.
     ''' </summary>
     Function save_csv(ByVal filename As String, ByVal dg As DataGridView, ByVal mode As FileMode, Optional ByVal var As Byte = 0) As Boolean
         Dim fs As FileStream
@@ -86,6 +90,7 @@ Public Class History
         Try
             fs = New FileStream(filename, mode)
         Catch ex As Exception
+            MsgBox("Error " + vbCrLf + ex.Message)
             Exit Function
         End Try
         If mode = FileMode.Create Then

@@ -86,6 +86,13 @@ Public Class HistoryTests
                    Assert.StartsWith("LinkUp,Berat,Tanggal,Grup,Shift,Waktu Timbang,", lines(0))
                    Assert.DoesNotContain("FA", lines(0))
                    Assert.StartsWith("LI.01,2.50,", lines(1))
+                   ' A file that cannot be written is reported.
+                   Using locked As New FileStream(file, FileMode.Open, FileAccess.Read, FileShare.None)
+                       Assert.False(hist.save_csv(file, hist.DataGridView1, FileMode.Create))
+                   End Using
+                   Assert.Single(Messages)
+                   Assert.StartsWith("Error", Messages(0))
+                   Messages.Clear()
                    hist.dtDari.Value = DateTime.Now.AddDays(1)
                    hist.dtHingga.Value = DateTime.Now.AddDays(1)
                    hist.btRefresh.PerformClick()
