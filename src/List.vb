@@ -177,21 +177,21 @@ Public Class List
             If DG.Item(Tipe & "ID", x - 1).Value.ToString = "" Then
                 'Save Baru
                 Dim value As String = ""
-                Dim params As New List(Of String)
+                Dim params As New List(Of Object)
                 For y = 1 To DG.ColumnCount
                     If DG.Columns(y - 1).Visible And Not DG.Columns(y - 1).ReadOnly Then
                         If value <> "" Then value += ","
                         Dim v As String = "NULL"
                         If DG.Item(y - 1, x - 1).Value.ToString <> "" Then
                             v = "@p" & params.Count
-                            params.Add(DG.Item(y - 1, x - 1).Value.ToString)
+                            params.Add(DG.Item(y - 1, x - 1).Value)
                         End If
                         value += v
                     End If
                 Next
                 Dim da As New SqlDataAdapter("insert into " + MainPage.DBName + "_" + Tipe + " (" & columnlist & ") select " & value & "  select @@identity LastID", Sql_Conn)
                 For p As Integer = 0 To params.Count - 1
-                    da.SelectCommand.Parameters.Add("@p" & p, System.Data.SqlDbType.VarChar).Value = params(p)
+                    da.SelectCommand.Parameters.AddWithValue("@p" & p, params(p))
                 Next
                 Dim ds As New DataSet
                 Me.disable = True
@@ -208,21 +208,21 @@ Public Class List
             If DG("Edited", x - 1).Value.ToString <> "" Then
                 If MainPage.SuperUser Then
                     Dim value As String = ""
-                    Dim params As New List(Of String)
+                    Dim params As New List(Of Object)
                     For y = 1 To DG.ColumnCount
                         If DG.Columns(y - 1).Visible And Not DG.Columns(y - 1).ReadOnly Then
                             If value <> "" Then value += ","
                             Dim v As String = "NULL"
                             If DG.Item(y - 1, x - 1).Value.ToString <> "" Then
                                 v = "@p" & params.Count
-                                params.Add(DG.Item(y - 1, x - 1).Value.ToString)
+                                params.Add(DG.Item(y - 1, x - 1).Value)
                             End If
                             value += DG.Columns(y - 1).Name.ToLower & "=" & v
                         End If
                     Next
                     Dim da As New SqlDataAdapter("update " + MainPage.DBName + "_" + Tipe + " set " & value & " where " & Tipe & "id=@id", Sql_Conn)
                     For p As Integer = 0 To params.Count - 1
-                        da.SelectCommand.Parameters.Add("@p" & p, System.Data.SqlDbType.VarChar).Value = params(p)
+                        da.SelectCommand.Parameters.AddWithValue("@p" & p, params(p))
                     Next
                     da.SelectCommand.Parameters.AddWithValue("@id", DG.Item(Tipe & "ID", x - 1).Value)
                     Dim ds As New DataSet
@@ -300,11 +300,14 @@ Public Class List
         Dim y As Short = CShort(Me.DG.CurrentCellAddress.Y)
         If y = -1 Then Exit Sub
         If MsgBox("Apakah anda yakin reset password " & DG("Username", y).Value.ToString & " ?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            Dim da As New SqlDataAdapter("update admin set password='1234' where adminid=@adminid", Sql_Conn)
+            ' Each reset gives a new random password, told only to the admin who reset it.
+            Dim newpassword As String = Guid.NewGuid.ToString("N").Substring(0, 8)
+            Dim da As New SqlDataAdapter("update admin set password=@password where adminid=@adminid", Sql_Conn)
+            da.SelectCommand.Parameters.AddWithValue("@password", newpassword)
             da.SelectCommand.Parameters.AddWithValue("@adminid", DG("AdminID", y).Value)
             Dim ds As New DataSet
             da.Fill(ds)
-            MsgBox("Done")
+            MsgBox("Done" & vbCrLf & "Password baru: " & newpassword)
         End If
     End Sub
 End Class
