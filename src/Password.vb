@@ -4,7 +4,10 @@ Public Class Password
     ''' from a cancel.
     ''' </summary>
     Public OK As Boolean = False
-    Public defpassword As String = "ripper"
+    ''' <summary>
+    ''' The settings password, from the application setting Password in QuanoRia.exe.config.
+    ''' </summary>
+    Public defpassword As String = My.Settings.Password
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Comparison ignores case on both sides.
         If txPassword.Text.ToLower = defpassword.ToLower Then
