@@ -23,8 +23,8 @@ Partial Class Mode
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Button1 = New System.Windows.Forms.Button()
-        Me.btPacker = New System.Windows.Forms.Button()
-        Me.btOutput = New System.Windows.Forms.Button()
+        Me.btCigaretteReject = New System.Windows.Forms.Button()
+        Me.btCFKurasan = New System.Windows.Forms.Button()
         Me.Button4 = New System.Windows.Forms.Button()
         Me.btMaker = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
@@ -43,25 +43,25 @@ Partial Class Mode
         Me.Button1.Text = "SAPON"
         Me.Button1.UseVisualStyleBackColor = True
         '
-        'btPacker
+        'btCigaretteReject
         '
-        Me.btPacker.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.btPacker.Location = New System.Drawing.Point(233, 26)
-        Me.btPacker.Name = "btPacker"
-        Me.btPacker.Size = New System.Drawing.Size(216, 192)
-        Me.btPacker.TabIndex = 1
-        Me.btPacker.Text = "CIGARETTE REJECT"
-        Me.btPacker.UseVisualStyleBackColor = True
+        Me.btCigaretteReject.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btCigaretteReject.Location = New System.Drawing.Point(233, 26)
+        Me.btCigaretteReject.Name = "btCigaretteReject"
+        Me.btCigaretteReject.Size = New System.Drawing.Size(216, 192)
+        Me.btCigaretteReject.TabIndex = 1
+        Me.btCigaretteReject.Text = "CIGARETTE REJECT"
+        Me.btCigaretteReject.UseVisualStyleBackColor = True
         '
-        'btOutput
+        'btCFKurasan
         '
-        Me.btOutput.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.btOutput.Location = New System.Drawing.Point(12, 224)
-        Me.btOutput.Name = "btOutput"
-        Me.btOutput.Size = New System.Drawing.Size(215, 192)
-        Me.btOutput.TabIndex = 2
-        Me.btOutput.Text = "CF KURASAN"
-        Me.btOutput.UseVisualStyleBackColor = True
+        Me.btCFKurasan.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btCFKurasan.Location = New System.Drawing.Point(12, 224)
+        Me.btCFKurasan.Name = "btCFKurasan"
+        Me.btCFKurasan.Size = New System.Drawing.Size(215, 192)
+        Me.btCFKurasan.TabIndex = 2
+        Me.btCFKurasan.Text = "CF KURASAN"
+        Me.btCFKurasan.UseVisualStyleBackColor = True
         '
         'Button4
         '
@@ -135,8 +135,8 @@ Partial Class Mode
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.btMaker)
         Me.Controls.Add(Me.Button4)
-        Me.Controls.Add(Me.btOutput)
-        Me.Controls.Add(Me.btPacker)
+        Me.Controls.Add(Me.btCFKurasan)
+        Me.Controls.Add(Me.btCigaretteReject)
         Me.Controls.Add(Me.Button1)
         Me.Name = "Mode"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
@@ -145,8 +145,8 @@ Partial Class Mode
 
     End Sub
     Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents btPacker As System.Windows.Forms.Button
-    Friend WithEvents btOutput As System.Windows.Forms.Button
+    Friend WithEvents btCigaretteReject As System.Windows.Forms.Button
+    Friend WithEvents btCFKurasan As System.Windows.Forms.Button
     Friend WithEvents Button4 As System.Windows.Forms.Button
     Friend WithEvents btMaker As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button

@@ -78,10 +78,9 @@ Public Class Mode
         Me.Close()
     End Sub
     ''' <summary>
-    ''' Despite its name, this handles btPacker, captioned "CIGARETTE REJECT". The type list is
-    ''' loaded from the _rejecttipe table.
+    ''' Handles "CIGARETTE REJECT". The type list is loaded from the _rejecttipe table.
     ''' </summary>
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btPacker.Click
+    Private Sub btCigaretteReject_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCigaretteReject.Click
         OK = True
 
         MainPg.btSet.Hide()
@@ -165,10 +164,10 @@ Public Class Mode
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this handles btOutput, captioned "CF KURASAN". Along with Ayakan, it is
-    ''' one of two modes that show btSet and txPengurang, here filled from the "CF" setting.
+    ''' Handles "CF KURASAN". Along with Ayakan, it is one of two modes that show btSet and
+    ''' txPengurang, here filled from the "CF" setting.
     ''' </summary>
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btOutput.Click
+    Private Sub btCFKurasan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCFKurasan.Click
         OK = True
 
         ' Only this handler and the Ayakan handler assign MainPg.mode. Every other mode keeps
@@ -403,7 +402,7 @@ Public Class Mode
     ''' Handles this form's Button2, captioned "OUTPUT". It matches Maker except that the link-up
     ''' fields are hidden.
     ''' </summary>
-    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         OK = True
 
@@ -473,7 +472,7 @@ Public Class Mode
     ''' <summary>
     ''' Handles this form's Button3, captioned "PACKER". It matches Maker.
     ''' </summary>
-    Private Sub Button3_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
         OK = True
 
