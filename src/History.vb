@@ -65,7 +65,7 @@ Public Class History
         DataGridView1.Height = Me.Height - DataGridView1.Top - 50
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSaveCSV.Click
+    Private Sub btSaveCSV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSaveCSV.Click
         If DataGridView1.RowCount = 0 Then
             MsgBox("Tabel kosong")
         Else

@@ -17,7 +17,7 @@ Public Class List
         Me.MdiParent = Nothing
     End Sub
 
-    Private Sub Job_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub List_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyData.ToString = "S, Control" Then
             Save()
         End If

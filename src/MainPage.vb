@@ -841,7 +841,7 @@ Public Class MainPage
         End If
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSetPrinter.Click
+    Private Sub btSetPrinter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSetPrinter.Click
         Dim tcmOk As New Password
         tcmOk.ShowDialog()
         If tcmOk.OK = False Then Exit Sub
@@ -859,7 +859,7 @@ Public Class MainPage
         End If
     End Sub
 
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSetCOMSerial.Click
+    Private Sub btSetCOMSerial_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSetCOMSerial.Click
         Dim tcmOk As New Password
         tcmOk.ShowDialog()
         If tcmOk.OK = False Then Exit Sub
@@ -1133,7 +1133,7 @@ Public Class MainPage
         ShowMode()
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChooseCode.Click
+    Private Sub btChooseCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChooseCode.Click
         Dim tcmOk As New Pilih2
         If btChooseCode.Text = "Choose CF" Then
             tcmOk.cf = True
@@ -1236,7 +1236,7 @@ Public Class MainPage
         MsgBox("Done")
     End Sub
 
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btResource.Click
+    Private Sub btResource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btResource.Click
         Dim tcmOk As New Password
         tcmOk.ShowDialog()
         If tcmOk.OK = False Then Exit Sub
@@ -1254,7 +1254,7 @@ Public Class MainPage
         tcmOk2.DG.ColumnHeadersVisible = True
 
     End Sub
-    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btItemCodeCF.Click
+    Private Sub btItemCodeCF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btItemCodeCF.Click
         Dim tcmOk As New Password
         tcmOk.ShowDialog()
         If tcmOk.OK = False Then Exit Sub
@@ -1308,7 +1308,7 @@ Public Class MainPage
         End If
     End Sub
 
-    Private Sub Button1_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRipperShort.Click
+    Private Sub btRipperShort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRipperShort.Click
         Dim tcmOk As New Password
         tcmOk.ShowDialog()
         If tcmOk.OK = False Then Exit Sub
@@ -1332,7 +1332,7 @@ Public Class MainPage
     ''' CheckBox1 is disabled in the designer, so apart from the development machine at load, this
     ''' dialog is the only way to turn on preview.
     ''' </summary>
-    Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim tcmOk As New Password
         tcmOk.defpassword = "preview"
         tcmOk.ShowDialog()
@@ -1353,7 +1353,7 @@ Public Class MainPage
 
     End Sub
 
-    Private Sub Button3_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCigRejectTipe.Click
+    Private Sub btCigRejectTipe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCigRejectTipe.Click
         Dim tcmOk As New Password
         tcmOk.ShowDialog()
         If tcmOk.OK = False Then Exit Sub
