@@ -661,11 +661,11 @@ Public Class MainPage
     ''' Opens the mode dialog modally. If it is cancelled, the main form closes.
     ''' </summary>
     Sub ShowMode()
-        Dim tcmOk As New Mode
-        tcmOk.MainPg = Me
-        tcmOk.ShowDialog()
+        Dim frmMode As New Mode
+        frmMode.MainPg = Me
+        frmMode.ShowDialog()
 
-        If tcmOk.OK = False Then
+        If frmMode.OK = False Then
             Me.Close()
         End If
     End Sub
@@ -823,28 +823,28 @@ Public Class MainPage
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim tcmOk As New Pilih
-        tcmOk.Sql_Conn = fghssql_conn
+        Dim frmPilih As New Pilih
+        frmPilih.Sql_Conn = fghssql_conn
         ' The link-up list comes from the cigcode table, filtered by a pattern that depends on the
         ' mode.
-        tcmOk.strsql = "select CP Deskripsi from cigcode where cp like '%i%' group by cp order by cp"
+        frmPilih.strsql = "select CP Deskripsi from cigcode where cp like '%i%' group by cp order by cp"
         If btMode.Text = "CF KURASAN" Then
-            tcmOk.strsql = "select CP Deskripsi from cigcode where cp like '%mi%' group by cp order by cp"
+            frmPilih.strsql = "select CP Deskripsi from cigcode where cp like '%mi%' group by cp order by cp"
 
         End If
         If btMode.Text.ToUpper.Contains("AYAKAN") Then
-            tcmOk.strsql = "select CP Deskripsi from cigcode where cp like '%mi%4' group by cp order by cp"
+            frmPilih.strsql = "select CP Deskripsi from cigcode where cp like '%mi%4' group by cp order by cp"
         End If
-        tcmOk.ShowDialog()
-        If tcmOk.OK = True Then
-            txLinkUp.Text = tcmOk.Val
+        frmPilih.ShowDialog()
+        If frmPilih.OK = True Then
+            txLinkUp.Text = frmPilih.Val
         End If
     End Sub
 
     Private Sub btSetPrinter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSetPrinter.Click
-        Dim tcmOk As New Password
-        tcmOk.ShowDialog()
-        If tcmOk.OK = False Then Exit Sub
+        Dim pw As New Password
+        pw.ShowDialog()
+        If pw.OK = False Then Exit Sub
         If (PrintDialog1.ShowDialog = Windows.Forms.DialogResult.OK) Then
             Dim ds As New DataSet
             ds.Tables.Add()
@@ -860,9 +860,9 @@ Public Class MainPage
     End Sub
 
     Private Sub btSetCOMSerial_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSetCOMSerial.Click
-        Dim tcmOk As New Password
-        tcmOk.ShowDialog()
-        If tcmOk.OK = False Then Exit Sub
+        Dim pw As New Password
+        pw.ShowDialog()
+        If pw.OK = False Then Exit Sub
         ' Only the stored value changes. The open port is not reopened until the next start.
         Dim COMSerialLoc As String = InputBox("Set COM Serial", "COM Serial", COMSerial)
         If COMSerialLoc = "" Then Exit Sub
@@ -1120,12 +1120,12 @@ Public Class MainPage
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim tcmOk As New Pilih
-        tcmOk.Sql_Conn = fghssql_conn
-        tcmOk.strsql = "declare @linkup varchar(200) set @linkup='" & txLinkUp.Text.Replace("'", "''") & "' select top 2 FACode Deskripsi from pohistory where cp=@linkup order by rtc desc"
-        tcmOk.ShowDialog()
-        If tcmOk.OK = True Then
-            txFACode.Text = tcmOk.Val
+        Dim frmPilih As New Pilih
+        frmPilih.Sql_Conn = fghssql_conn
+        frmPilih.strsql = "declare @linkup varchar(200) set @linkup='" & txLinkUp.Text.Replace("'", "''") & "' select top 2 FACode Deskripsi from pohistory where cp=@linkup order by rtc desc"
+        frmPilih.ShowDialog()
+        If frmPilih.OK = True Then
+            txFACode.Text = frmPilih.Val
         End If
     End Sub
 
@@ -1134,26 +1134,26 @@ Public Class MainPage
     End Sub
 
     Private Sub btChooseCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChooseCode.Click
-        Dim tcmOk As New Pilih2
+        Dim frmPilih2 As New Pilih2
         If btChooseCode.Text = "Choose CF" Then
-            tcmOk.cf = True
+            frmPilih2.cf = True
             ' CF mode lists item codes together with their CF type. The type is set only when it
             ' matches an item in the type list.
-            tcmOk.strsql = "select ItemCodeCFID,p.Deskripsi,tp.Deskripsi TipeCF from " & DBName & "_itemcodecf p left join " & DBName & "_tipecf tp on p.deskripsi=tp.cf where p.deskripsi like '%#FILTER#%' order by p.deskripsi"
+            frmPilih2.strsql = "select ItemCodeCFID,p.Deskripsi,tp.Deskripsi TipeCF from " & DBName & "_itemcodecf p left join " & DBName & "_tipecf tp on p.deskripsi=tp.cf where p.deskripsi like '%#FILTER#%' order by p.deskripsi"
 
             Dim sqd As New SqlClient.SqlDataAdapter("select ItemCodeCFID,p.Deskripsi,tp.Deskripsi TipeCF from " & DBName & "_itemcodecf p left join " & DBName & "_tipecf tp on p.deskripsi=tp.cf order by p.deskripsi", sql_conn)
             Dim dt As New DataTable
             sqd.Fill(dt)
-            tcmOk.DataGridView1.DataSource = dt
-            tcmOk.DataGridView1.Columns("Deskripsi").Width = 200
-            tcmOk.DataGridView1.Columns("ItemCodeCFID").Visible = False
+            frmPilih2.DataGridView1.DataSource = dt
+            frmPilih2.DataGridView1.Columns("Deskripsi").Width = 200
+            frmPilih2.DataGridView1.Columns("ItemCodeCFID").Visible = False
 
 
-            tcmOk.ShowDialog()
-            If tcmOk.OK = True Then
-                txCigaretteCode.Text = tcmOk.DataGridView1.Item("Deskripsi", tcmOk.Pos).Value.ToString
-                If txTipe.Items.Contains(tcmOk.DataGridView1.Item("TipeCF", tcmOk.Pos).Value.ToString) Then
-                    txTipe.Text = tcmOk.DataGridView1.Item("TipeCF", tcmOk.Pos).Value.ToString
+            frmPilih2.ShowDialog()
+            If frmPilih2.OK = True Then
+                txCigaretteCode.Text = frmPilih2.DataGridView1.Item("Deskripsi", frmPilih2.Pos).Value.ToString
+                If txTipe.Items.Contains(frmPilih2.DataGridView1.Item("TipeCF", frmPilih2.Pos).Value.ToString) Then
+                    txTipe.Text = frmPilih2.DataGridView1.Item("TipeCF", frmPilih2.Pos).Value.ToString
                 Else
                     txTipe.SelectedIndex = -1
                 End If
@@ -1169,41 +1169,41 @@ Public Class MainPage
                 sqd = New SqlClient.SqlDataAdapter("select CigCode from cigcode group by cigcode", fghssql_conn)
                 Dim dt As New DataTable
                 sqd.Fill(dt)
-                tcmOk.DataGridView1.DataSource = dt
-                tcmOk.ShowDialog()
-                If tcmOk.OK = True Then
-                    txCigaretteCode.Text = tcmOk.DataGridView1.Item("CigCode", tcmOk.Pos).Value.ToString
+                frmPilih2.DataGridView1.DataSource = dt
+                frmPilih2.ShowDialog()
+                If frmPilih2.OK = True Then
+                    txCigaretteCode.Text = frmPilih2.DataGridView1.Item("CigCode", frmPilih2.Pos).Value.ToString
 
                 End If
 
             Else
                 Dim dt As New DataTable
                 sqd.Fill(dt)
-                tcmOk.DataGridView1.DataSource = dt
-                tcmOk.DataGridView1.Columns("ProdDesc").Width = 200
-                For i = 1 To tcmOk.DataGridView1.ColumnCount
-                    tcmOk.DataGridView1.Columns(i - 1).Visible = False
+                frmPilih2.DataGridView1.DataSource = dt
+                frmPilih2.DataGridView1.Columns("ProdDesc").Width = 200
+                For i = 1 To frmPilih2.DataGridView1.ColumnCount
+                    frmPilih2.DataGridView1.Columns(i - 1).Visible = False
                 Next
 
 
-                tcmOk.DataGridView1.Columns("Urutan").Visible = True
-                tcmOk.DataGridView1.Columns("FACode").Visible = True
-                tcmOk.DataGridView1.Columns("PONumber").Visible = True
-                tcmOk.DataGridView1.Columns("ProdDesc").Visible = True
-                If tcmOk.DataGridView1.Columns.Contains("CigCode") Then
-                    tcmOk.DataGridView1.Columns("CigCode").Visible = True
+                frmPilih2.DataGridView1.Columns("Urutan").Visible = True
+                frmPilih2.DataGridView1.Columns("FACode").Visible = True
+                frmPilih2.DataGridView1.Columns("PONumber").Visible = True
+                frmPilih2.DataGridView1.Columns("ProdDesc").Visible = True
+                If frmPilih2.DataGridView1.Columns.Contains("CigCode") Then
+                    frmPilih2.DataGridView1.Columns("CigCode").Visible = True
 
                 End If
-                tcmOk.tmStart.Enabled = True
-                tcmOk.ShowDialog()
-                If tcmOk.OK = True Then
-                    If tcmOk.DataGridView1.Columns.Contains("CigCode") Then
-                        txCigaretteCode.Text = tcmOk.DataGridView1.Item("CigCode", tcmOk.Pos).Value.ToString
+                frmPilih2.tmStart.Enabled = True
+                frmPilih2.ShowDialog()
+                If frmPilih2.OK = True Then
+                    If frmPilih2.DataGridView1.Columns.Contains("CigCode") Then
+                        txCigaretteCode.Text = frmPilih2.DataGridView1.Item("CigCode", frmPilih2.Pos).Value.ToString
 
                     End If
                     ' Setting the FA code starts the history lookup in txFACode_TextChanged. The
                     ' grid's description then overwrites whatever that lookup put there.
-                    txFACode.Text = tcmOk.DataGridView1.Item("FACode", tcmOk.Pos).Value.ToString
+                    txFACode.Text = frmPilih2.DataGridView1.Item("FACode", frmPilih2.Pos).Value.ToString
 
                     sqd = New SqlClient.SqlDataAdapter("select * from " & DBName & "_rejecttipe where facode=@facode", sql_conn)
                     sqd.SelectCommand.Parameters.AddWithValue("@facode", txFACode.Text)
@@ -1214,10 +1214,10 @@ Public Class MainPage
                         txTipe.Text = dt.Rows(0)("Deskripsi").ToString
 
                     End If
-                    txProdDesc.Text = tcmOk.DataGridView1.Item("ProdDesc", tcmOk.Pos).Value.ToString
-                    txPONumber.Text = tcmOk.DataGridView1.Item("PONumber", tcmOk.Pos).Value.ToString
+                    txProdDesc.Text = frmPilih2.DataGridView1.Item("ProdDesc", frmPilih2.Pos).Value.ToString
+                    txPONumber.Text = frmPilih2.DataGridView1.Item("PONumber", frmPilih2.Pos).Value.ToString
                     ' An empty PO becomes "0" so the PO check in btPrint_Click passes.
-                    If tcmOk.DataGridView1.Item("PONumber", tcmOk.Pos).Value.ToString = "" Then
+                    If frmPilih2.DataGridView1.Item("PONumber", frmPilih2.Pos).Value.ToString = "" Then
                         txPONumber.Text = "0"
                     End If
                 End If
@@ -1237,93 +1237,93 @@ Public Class MainPage
     End Sub
 
     Private Sub btResource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btResource.Click
-        Dim tcmOk As New Password
-        tcmOk.ShowDialog()
-        If tcmOk.OK = False Then Exit Sub
-        Dim tcmOk2 As New List
-        tcmOk2.Sql_Conn = sql_conn
-        tcmOk2.libList = New DataGridViewLib
-        tcmOk2.libList.InsertRowHeight(30)
-        tcmOk2.Tipe = "Resource"
-        tcmOk2.Text = "Resource"
-        tcmOk2.OrderBy = "Deskripsi"
-        tcmOk2.Show()
-        tcmOk2.DG.Columns("Deskripsi").HeaderText = "Resource"
+        Dim pw As New Password
+        pw.ShowDialog()
+        If pw.OK = False Then Exit Sub
+        Dim frmList As New List
+        frmList.Sql_Conn = sql_conn
+        frmList.libList = New DataGridViewLib
+        frmList.libList.InsertRowHeight(30)
+        frmList.Tipe = "Resource"
+        frmList.Text = "Resource"
+        frmList.OrderBy = "Deskripsi"
+        frmList.Show()
+        frmList.DG.Columns("Deskripsi").HeaderText = "Resource"
 
-        tcmOk2.libList.SetHeader(tcmOk2.DG, 45, 0, 0, 0, False, 100, False, True)
-        tcmOk2.DG.ColumnHeadersVisible = True
+        frmList.libList.SetHeader(frmList.DG, 45, 0, 0, 0, False, 100, False, True)
+        frmList.DG.ColumnHeadersVisible = True
 
     End Sub
     Private Sub btItemCodeCF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btItemCodeCF.Click
-        Dim tcmOk As New Password
-        tcmOk.ShowDialog()
-        If tcmOk.OK = False Then Exit Sub
-        Dim tcmOk2 As New List
-        tcmOk2.Sql_Conn = sql_conn
-        tcmOk2.libList = New DataGridViewLib
-        tcmOk2.libList.InsertRowHeight(30)
-        tcmOk2.Tipe = "ItemCodeCF"
-        tcmOk2.Text = "ItemCode CF"
-        tcmOk2.OrderBy = "Deskripsi"
-        tcmOk2.Show()
+        Dim pw As New Password
+        pw.ShowDialog()
+        If pw.OK = False Then Exit Sub
+        Dim frmList As New List
+        frmList.Sql_Conn = sql_conn
+        frmList.libList = New DataGridViewLib
+        frmList.libList.InsertRowHeight(30)
+        frmList.Tipe = "ItemCodeCF"
+        frmList.Text = "ItemCode CF"
+        frmList.OrderBy = "Deskripsi"
+        frmList.Show()
 
-        tcmOk2.DG.Columns("Deskripsi").HeaderText = "Resource"
+        frmList.DG.Columns("Deskripsi").HeaderText = "Resource"
 
-        tcmOk2.libList.SetHeader(tcmOk2.DG, 45, 0, 0, 0, False, 100, False, True)
-        tcmOk2.DG.ColumnHeadersVisible = True
+        frmList.libList.SetHeader(frmList.DG, 45, 0, 0, 0, False, 100, False, True)
+        frmList.DG.ColumnHeadersVisible = True
 
     End Sub
 
     Private Sub btChooseCutFiller_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChooseCutFiller.Click
-        Dim tcmOk As New Pilih2
+        Dim frmPilih2 As New Pilih2
         Dim sqd As New SqlClient.SqlDataAdapter("Select ItemCodeCFID, Deskripsi from " & DBName & "_itemcodecf order by deskripsi", sql_conn)
         Dim dt As New DataTable
         sqd.Fill(dt)
-        tcmOk.DataGridView1.DataSource = dt
-        tcmOk.DataGridView1.Columns("Deskripsi").Width = 200
-        tcmOk.DataGridView1.Columns("ItemCodeCFID").Visible = False
+        frmPilih2.DataGridView1.DataSource = dt
+        frmPilih2.DataGridView1.Columns("Deskripsi").Width = 200
+        frmPilih2.DataGridView1.Columns("ItemCodeCFID").Visible = False
 
 
-        tcmOk.Button1.Visible = False
-        tcmOk.ShowDialog()
-        If tcmOk.OK = True Then
-            txCutFiller.Text = tcmOk.DataGridView1.Item("Deskripsi", tcmOk.Pos).Value.ToString
+        frmPilih2.Button1.Visible = False
+        frmPilih2.ShowDialog()
+        If frmPilih2.OK = True Then
+            txCutFiller.Text = frmPilih2.DataGridView1.Item("Deskripsi", frmPilih2.Pos).Value.ToString
 
         End If
     End Sub
 
     Private Sub btChooseRipper_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChooseRipper.Click
-        Dim tcmOk As New Pilih2
+        Dim frmPilih2 As New Pilih2
         Dim sqd As New SqlClient.SqlDataAdapter("Select Kode, Deskripsi from " & DBName & "_rippershort where deskripsi Not Like '0%' order by deskripsi", sql_conn)
         Dim dt As New DataTable
         sqd.Fill(dt)
-        tcmOk.DataGridView1.DataSource = dt
-        tcmOk.DataGridView1.Columns("Deskripsi").Width = 200
+        frmPilih2.DataGridView1.DataSource = dt
+        frmPilih2.DataGridView1.Columns("Deskripsi").Width = 200
 
-        tcmOk.Button1.Visible = False
-        tcmOk.ShowDialog()
-        If tcmOk.OK = True Then
-            txRipper.Text = tcmOk.DataGridView1.Item("Kode", tcmOk.Pos).Value.ToString
+        frmPilih2.Button1.Visible = False
+        frmPilih2.ShowDialog()
+        If frmPilih2.OK = True Then
+            txRipper.Text = frmPilih2.DataGridView1.Item("Kode", frmPilih2.Pos).Value.ToString
 
         End If
     End Sub
 
     Private Sub btRipperShort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRipperShort.Click
-        Dim tcmOk As New Password
-        tcmOk.ShowDialog()
-        If tcmOk.OK = False Then Exit Sub
-        Dim tcmOk2 As New List
-        tcmOk2.Sql_Conn = sql_conn
-        tcmOk2.libList = New DataGridViewLib
-        tcmOk2.libList.InsertRowHeight(30)
-        tcmOk2.Tipe = "RipperShort"
-        tcmOk2.Text = "Resource"
-        tcmOk2.OrderBy = "Deskripsi"
-        tcmOk2.Show()
+        Dim pw As New Password
+        pw.ShowDialog()
+        If pw.OK = False Then Exit Sub
+        Dim frmList As New List
+        frmList.Sql_Conn = sql_conn
+        frmList.libList = New DataGridViewLib
+        frmList.libList.InsertRowHeight(30)
+        frmList.Tipe = "RipperShort"
+        frmList.Text = "Resource"
+        frmList.OrderBy = "Deskripsi"
+        frmList.Show()
 
 
-        tcmOk2.libList.SetHeader(tcmOk2.DG, 45, 0, 0, 0, False, 100, False, True)
-        tcmOk2.DG.ColumnHeadersVisible = True
+        frmList.libList.SetHeader(frmList.DG, 45, 0, 0, 0, False, 100, False, True)
+        frmList.DG.ColumnHeadersVisible = True
 
     End Sub
 
@@ -1333,10 +1333,10 @@ Public Class MainPage
     ''' dialog is the only way to turn on preview.
     ''' </summary>
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        Dim tcmOk As New Password
-        tcmOk.defpassword = "preview"
-        tcmOk.ShowDialog()
-        If tcmOk.OK = True Then
+        Dim pw As New Password
+        pw.defpassword = "preview"
+        pw.ShowDialog()
+        If pw.OK = True Then
             CheckBox1.Checked = True
         End If
     End Sub
@@ -1354,41 +1354,41 @@ Public Class MainPage
     End Sub
 
     Private Sub btCigRejectTipe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCigRejectTipe.Click
-        Dim tcmOk As New Password
-        tcmOk.ShowDialog()
-        If tcmOk.OK = False Then Exit Sub
-        Dim tcmOk2 As New List
-        tcmOk2.Sql_Conn = sql_conn
-        tcmOk2.libList = New DataGridViewLib
-        tcmOk2.libList.InsertRowHeight(30)
-        tcmOk2.Tipe = "RejectTipe"
-        tcmOk2.Text = "Cig.Reject Tipe"
-        tcmOk2.OrderBy = "Deskripsi"
-        tcmOk2.Show()
+        Dim pw As New Password
+        pw.ShowDialog()
+        If pw.OK = False Then Exit Sub
+        Dim frmList As New List
+        frmList.Sql_Conn = sql_conn
+        frmList.libList = New DataGridViewLib
+        frmList.libList.InsertRowHeight(30)
+        frmList.Tipe = "RejectTipe"
+        frmList.Text = "Cig.Reject Tipe"
+        frmList.OrderBy = "Deskripsi"
+        frmList.Show()
 
-        tcmOk2.libList.SetHeader(tcmOk2.DG, 45, 0, 0, 0, False, 100, False, True)
-        tcmOk2.DG.ColumnHeadersVisible = True
+        frmList.libList.SetHeader(frmList.DG, 45, 0, 0, 0, False, 100, False, True)
+        frmList.DG.ColumnHeadersVisible = True
 
     End Sub
 
     Private Sub btTipeCF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btTipeCF.Click
-        Dim tcmOk As New Password
-        tcmOk.ShowDialog()
-        If tcmOk.OK = False Then Exit Sub
-        Dim tcmOk2 As New List
-        tcmOk2.Sql_Conn = sql_conn
-        tcmOk2.libList = New DataGridViewLib
-        tcmOk2.libList.InsertRowHeight(30)
-        tcmOk2.Tipe = "TipeCF"
-        tcmOk2.Text = "Tipe CF"
-        tcmOk2.OrderBy = "Deskripsi"
-        tcmOk2.Show()
+        Dim pw As New Password
+        pw.ShowDialog()
+        If pw.OK = False Then Exit Sub
+        Dim frmList As New List
+        frmList.Sql_Conn = sql_conn
+        frmList.libList = New DataGridViewLib
+        frmList.libList.InsertRowHeight(30)
+        frmList.Tipe = "TipeCF"
+        frmList.Text = "Tipe CF"
+        frmList.OrderBy = "Deskripsi"
+        frmList.Show()
 
 
-        tcmOk2.DG.Columns("Deskripsi").HeaderText = "Tipe CF"
+        frmList.DG.Columns("Deskripsi").HeaderText = "Tipe CF"
 
-        tcmOk2.libList.SetHeader(tcmOk2.DG, 45, 0, 0, 0, False, 100, False, True)
-        tcmOk2.DG.ColumnHeadersVisible = True
+        frmList.libList.SetHeader(frmList.DG, 45, 0, 0, 0, False, 100, False, True)
+        frmList.DG.ColumnHeadersVisible = True
 
     End Sub
 
