@@ -10,7 +10,7 @@ Public Class DataGridViewLib
     Public DisableDeleteDG As Boolean = False
     Public JobMode As Boolean = False
     Public NumericRow(100) As String
-    Dim mainform As Panel
+    Dim gridPanel As Panel
     Dim MainPanel As Panel
     Dim AdaSubTotal(100) As String
     ''' <summary>
@@ -94,17 +94,17 @@ Public Class DataGridViewLib
     ''' edge exactly at posX, which is the box directly to the left.
     ''' </summary>
     Private Function FindText(ByVal eform As Object, ByVal Name As String, ByVal posX As Int16, ByRef outtx As TextBox, ByVal tag As String) As Boolean
-        Dim DX As Boolean = False
+        Dim found As Boolean = False
 
         For Each ctrl As Object In eform.Controls
             If TypeOf ctrl Is TextBox Then
-                Dim brd As TextBox = CType(ctrl, TextBox)
-                If brd.Text = Name And brd.Tag.ToString = tag And brd.Right = posX Then
-                    outtx = brd : DX = True : Exit For
+                Dim tx As TextBox = CType(ctrl, TextBox)
+                If tx.Text = Name And tx.Tag.ToString = tag And tx.Right = posX Then
+                    outtx = tx : found = True : Exit For
                 End If
             End If
         Next
-        Return DX
+        Return found
     End Function
     Public Function TipeString(ByVal input As String) As String
         Dim huruf As String = ""
@@ -309,10 +309,10 @@ Public Class DataGridViewLib
         If e.KeyCode = Keys.F1 Then
             If lstDG.Visible = False Then
                 Dim dg As DataGridView = CType(sender, DataGridView)
-                Dim crX As Int16 = dg.CurrentCellAddress.Y
-                If crX > -1 Then
+                Dim crY As Int16 = dg.CurrentCellAddress.Y
+                If crY > -1 Then
                     If JobMode Then
-                        If Convert.ToString(dg.Item("Department", crX).Value) = "Purchasing" Or Not dg.Columns(dg.CurrentCellAddress.X).Name = "Description" Then
+                        If Convert.ToString(dg.Item("Department", crY).Value) = "Purchasing" Or Not dg.Columns(dg.CurrentCellAddress.X).Name = "Description" Then
                             ShowList(Convert.ToString(dg.CurrentCell.Value))
                         End If
                     Else
@@ -326,10 +326,10 @@ Public Class DataGridViewLib
             ' selected cells are cleared.
             If DisableDeleteDG = False And dg.SelectedRows.Count = 0 Then
                 Dim dg As DataGridView = CType(sender, DataGridView)
-                For Each brd As Object In dg.SelectedCells
-                    If TypeOf brd Is DataGridViewCell Then
-                        Dim txt As DataGridViewCell = CType(brd, DataGridViewCell)
-                        If Not txt.ReadOnly Then txt.Value = DBNull.Value
+                For Each selected As Object In dg.SelectedCells
+                    If TypeOf selected Is DataGridViewCell Then
+                        Dim cell As DataGridViewCell = CType(selected, DataGridViewCell)
+                        If Not cell.ReadOnly Then cell.Value = DBNull.Value
                     End If
                 Next
             End If
@@ -529,7 +529,7 @@ Public Class DataGridViewLib
 
         End Try
     End Sub
-    Private Sub MainForm_Resize(sender As Object, e As EventArgs)
+    Private Sub gridPanel_Resize(sender As Object, e As EventArgs)
     End Sub
     Public Sub InsertSubTotal(ByVal input As String)
         AdaSubTotal(subtotalcnt) = input
@@ -561,22 +561,22 @@ Public Class DataGridViewLib
     ''' </summary>
     Public Function CreateDatagrid(ByVal mypanel As Panel, ByVal dt As DataTable, ByVal colwidth As Integer, ByVal StartX As Int16, ByVal StartY As Int16) As DataGridView
         enableSet = False
-        Dim gj As Form = New Form
+        Dim frm As Form = New Form
         ' Clicking the form closes the list only when mypanel sits directly on a Form; otherwise
         ' the handler is skipped.
         Try
-            gj = CType(mypanel.Parent, Form)
-            AddHandler gj.MouseClick, AddressOf myform_MouseClick
+            frm = CType(mypanel.Parent, Form)
+            AddHandler frm.MouseClick, AddressOf myform_MouseClick
         Catch ex As Exception
 
         End Try
-        mainform = mypanel
-        MainPanel = New Panel : mainform.Controls.Add(MainPanel)
+        gridPanel = mypanel
+        MainPanel = New Panel : gridPanel.Controls.Add(MainPanel)
         AddHandler tm.Tick, AddressOf tm_Tick
-        MainPanel.Height = mainform.Height - 40
-        lstDG = New ListBox : mainform.Controls.Add(lstDG)
+        MainPanel.Height = gridPanel.Height - 40
+        lstDG = New ListBox : gridPanel.Controls.Add(lstDG)
         panelTotal = New Panel
-        panelTotalFreeze = New Panel : mainform.Controls.Add(panelTotal) : mainform.Controls.Add(panelTotalFreeze)
+        panelTotalFreeze = New Panel : gridPanel.Controls.Add(panelTotal) : gridPanel.Controls.Add(panelTotalFreeze)
         lstDG.Hide()
         Dim posX As Int16 = StartX
         Dim posY As Int16 = StartY
@@ -610,14 +610,14 @@ Public Class DataGridViewLib
         panelTotalFreeze.Visible = False
         panelTotalFreeze.BringToFront()
 
-        AddHandler mainform.Resize, AddressOf MainForm_Resize
+        AddHandler gridPanel.Resize, AddressOf gridPanel_Resize
         dg = New DataGridViewMod()
         Try
-            dg.Font = gj.Font
+            dg.Font = frm.Font
         Catch ex As Exception
             dg.Font = titlefont
         End Try
-        mainform.Controls.Add(dg)
+        gridPanel.Controls.Add(dg)
         ' HScrollDG is the grid's own horizontal scroll bar, which the handler below depends on.
         For Each ctrl As Object In dg.Controls
             If TypeOf ctrl Is HScrollBar Then
@@ -759,11 +759,11 @@ Public Class DataGridViewLib
                             ' #FILTER# and #TEXTBOXNAME# tokens may be written in any case. The
                             ' inserted values keep their case, with quotes doubled.
                             Dim SQL As String = strSQL(i).ToUpper.Replace("#FILTER#", Replace(dg.Item(e.ColumnIndex, e.RowIndex).Value.ToString, "'", "''"))
-                            Dim gj As Form = mainform.FindForm
-                            For Each ctrl As Object In gj.Controls
+                            Dim frm As Form = gridPanel.FindForm
+                            For Each ctrl As Object In frm.Controls
                                 If TypeOf ctrl Is TextBox Then
-                                    Dim brd As TextBox = CType(ctrl, TextBox)
-                                    SQL = SQL.Replace("#" & brd.Name.ToUpper & "#", Replace(brd.Text, "'", "''"))
+                                    Dim tx As TextBox = CType(ctrl, TextBox)
+                                    SQL = SQL.Replace("#" & tx.Name.ToUpper & "#", Replace(tx.Text, "'", "''"))
                                 End If
                             Next
                             Dim dads As New SqlClient.SqlDataAdapter(SQL, MainPage.sql_conn)
@@ -873,9 +873,9 @@ Public Class DataGridViewLib
                 MainPanel.Controls.Remove(ctrl)
             End If
         Next
-        For Each ctrl As Object In mainform.Controls.Cast(Of Control).ToList
+        For Each ctrl As Object In gridPanel.Controls.Cast(Of Control).ToList
             If TypeOf ctrl Is TextBox Then
-                mainform.Controls.Remove(ctrl)
+                gridPanel.Controls.Remove(ctrl)
             End If
         Next
         ' Kept so ResetHeader can replay this call.
@@ -919,7 +919,7 @@ Public Class DataGridViewLib
         If dg.RowHeadersVisible Then CountWidth += dg.RowHeadersWidth
         Dim KolomTerakhir As Int16 = 0
         Dim PercWidth As Int16 = 0
-        Dim WidthTotal As Integer = mainform.Width * PersenRata / 100
+        Dim WidthTotal As Integer = gridPanel.Width * PersenRata / 100
         If KolomRata = False Then WidthTotal = PersenRata ' littel hack
         For i As Int16 = 1 To dg.Columns.Count
             If dg.Columns(i - 1).Visible Then
@@ -1015,7 +1015,7 @@ Public Class DataGridViewLib
                 posX += headerWidth
             End If
         Next
-        dg.Width = mainform.Width
+        dg.Width = gridPanel.Width
         dg.BringToFront()
         MainPanel.Width = CountWidth + 21
         panelTotal.Width = MainPanel.Width
@@ -1093,11 +1093,11 @@ Public Class DataGridViewLib
                 If sqlall.Contains("#TX") Then
 
 
-                    Dim curr As Form = mainform.FindForm
+                    Dim curr As Form = gridPanel.FindForm
                     For Each ctrl As Object In curr.Controls
                         If TypeOf ctrl Is TextBox Then
-                            Dim brd As TextBox = CType(ctrl, TextBox)
-                            sqlall = sqlall.Replace("#" & brd.Name.ToUpper & "#", Replace(brd.Text, "'", "''"))
+                            Dim tx As TextBox = CType(ctrl, TextBox)
+                            sqlall = sqlall.Replace("#" & tx.Name.ToUpper & "#", Replace(tx.Text, "'", "''"))
                         End If
                     Next
                 End If
@@ -1141,9 +1141,9 @@ Public Class DataGridViewLib
         Next
     End Sub
     Private Sub txtNumeric_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim brd As TextBox = CType(sender, TextBox)
+        Dim tx As TextBox = CType(sender, TextBox)
         ' Only a real change of text re-queries.
-        If Not oldnum = brd.Text Then
+        If Not oldnum = tx.Text Then
             If JobMode Then
                 If dg.Item("Department", dg.CurrentCellAddress.Y).Value.ToString = "Purchasing" Or Not dg.Columns(dg.CurrentCellAddress.X).Name = "Description" Then
                     ShowList(txtNumeric.Text)
@@ -1152,7 +1152,7 @@ Public Class DataGridViewLib
                 ShowList(txtNumeric.Text)
             End If
         End If
-        oldnum = brd.Text
+        oldnum = tx.Text
     End Sub
 
 End Class

@@ -2,9 +2,9 @@ Public Class Find
   Public DG As DataGridView
 
   Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-    fundest()
+    FindNext()
   End Sub
-  Sub fundest()
+  Sub FindNext()
     Dim pos As Integer
     Dim i, j As Short
     Dim b As Boolean
@@ -42,7 +42,7 @@ Public Class Find
 
   Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
     If e.KeyChar = Chr(13) Then
-      fundest()
+      FindNext()
     End If
   End Sub
 
