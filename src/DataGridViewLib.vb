@@ -509,9 +509,6 @@ Public Class DataGridViewLib
     ''' </summary>
     Private Sub lstDG_KeyPress(sender As Object, e As KeyPressEventArgs)
         Dim out As String = dsLst.Tables(0).Rows(lstDG.SelectedIndex).Item("Deskripsi")
-        Dim X As Int16 = dg.CurrentCellAddress.X
-        Dim y As Int16 = dg.CurrentCellAddress.Y
-        Dim JRatio As Boolean = False
         dg.CurrentCell.Value = out
         lstDG.Items.Clear()
         lstDG.Visible = False
@@ -580,7 +577,6 @@ Public Class DataGridViewLib
         lstDG.Hide()
         Dim posX As Int16 = StartX
         Dim posY As Int16 = StartY
-        Dim width As Int16 = 300
         ' Levels = the most "_" in any column name plus one, so "Berat_Bruto" gives 2.
         Dim MaxRow As Int16 = GetMax(dt)
         Dim subtotal As Boolean = False
@@ -941,7 +937,6 @@ Public Class DataGridViewLib
         posX = StartX
         If dg.RowHeadersVisible Then posX += dg.RowHeadersWidth
         posY = StartY
-        Dim width As Int16 = 300
         dg.ColumnHeadersVisible = False
         Dim MaxRow As Int16 = GetMax(dg)
         Dim FirstRun As Boolean = True

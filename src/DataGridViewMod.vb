@@ -9,7 +9,6 @@ Public Class DataGridViewMod
     Public dataInput As String = ""
     Public modeatas As Boolean = False
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
-        Dim Ret As Boolean = True
         If processcmddisable Then
             Return True
         End If
@@ -86,8 +85,7 @@ Public Class DataGridViewMod
         End If
         ' Handled keys reach the base as Keys.None, so its own Enter or Down movement does not
         ' run.
-        Ret = MyBase.ProcessCmdKey(msg, keyData)
-        Return Ret
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
     Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
         ' Clearing Enter here keeps the grid and its parent form from acting on it.

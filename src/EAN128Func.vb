@@ -13,8 +13,6 @@ Public Class EAN128Func
         End If
     End Sub
     Public Function code128(ByVal input As String) As String
-        Dim INPUT128 As String
-        INPUT128 = input
         Dim Result1 As String 'use this to return the result of the function
         Dim BC As String 'String to analyse
         Dim TEMPBC As String 'Barcode
@@ -24,7 +22,7 @@ Public Class EAN128Func
         Dim TYPECODE As Object
         Dim CURRENTCODE As Object
         Result1 = ""
-        BC = INPUT128
+        BC = input
         'Test if BC only contain ASCII character
         If Len(BC) > 0 Then
             For I = 1 To Len(BC)

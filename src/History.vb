@@ -85,7 +85,6 @@ Public Class History
     ''' </summary>
     Function save_csv(ByVal filename As String, ByVal dg As DataGridView, ByVal mode As FileMode, Optional ByVal var As Byte = 0) As Boolean
         Dim fs As FileStream
-        Dim flag As Boolean = False
         Dim x, y, z As Integer
         Try
             fs = New FileStream(filename, mode)
@@ -133,8 +132,7 @@ Public Class History
             fs.WriteByte(Asc(vbLf) Xor var)
         Next
         fs.Close()
-        flag = True
-        Return flag
+        Return True
     End Function
 
     Private Sub btReprint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btReprint.Click

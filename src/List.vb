@@ -25,8 +25,6 @@ Public Class List
 
     Private Sub List_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.libList.InsertUnique("Kode")
-        Dim r() As Short
-        ReDim r(1000)
         Dim da As New SqlDataAdapter("select '' Edited,* from " + MainPage.DBName + "_" + Tipe + " order by " + OrderBy, Sql_Conn)
         If strsql <> "" Then
             da = New SqlDataAdapter(strsql, Sql_Conn)

@@ -279,9 +279,6 @@ Public Class MainPage
         DefPgSetting.PaperSize = paper
         DefPgSetting.Landscape = True
         DefPgSetting.PrinterSettings.Collate = False
-        ' This drops only the local reference. The settings remain on the document's
-        ' DefaultPageSettings.
-        DefPgSetting = Nothing
 
         If CheckBox1.Checked Then
             PrintPreviewDialog1.Document = Print_BarcodeSys
@@ -914,8 +911,6 @@ Public Class MainPage
         SFCounter.LineAlignment = StringAlignment.Center
 
         ''header judul
-        Dim FontCounter As Integer
-        FontCounter = 35
 
         Dim fdHead As New Font("Arial", fontHeader - 5, FontStyle.Bold)
         Dim modeKirimRS As String
