@@ -421,7 +421,7 @@ Public Class DataGridViewLib
     ''' through.
     ''' </summary>
     Private Sub txtNumeric_KeyPress(sender As Object, e As KeyPressEventArgs)
-        If e.KeyChar = ChrW(27) Then
+        If e.KeyChar = ChrW(Keys.Escape) Then
             GantiNumeric = False
             Exit Sub
         End If
@@ -429,7 +429,7 @@ Public Class DataGridViewLib
             If NumericRow(i) = "" Then Exit For
             Try
                 If Int(NumericRow(i)) = dg.CurrentCellAddress.Y Then
-                    If (e.KeyChar >= "0" And e.KeyChar <= "9") Or e.KeyChar = Chr(8) Or e.KeyChar = "." Then
+                    If (e.KeyChar >= "0" And e.KeyChar <= "9") Or e.KeyChar = Chr(Keys.Back) Or e.KeyChar = "." Then
                     Else
                         e.Handled = True : Exit Sub
                     End If
@@ -481,12 +481,12 @@ Public Class DataGridViewLib
             ' line and text after the last line break is dropped.
             For x = 1 To vs.Length
                 Select Case Asc(vs.Substring(x - 1, 1))
-                    Case 13
+                    Case Asc(vbCr)
                         InsertValueIntoCell(dg, SX, SY, vs2)
                         SY = SY + 1
                         SX = crX
                         vs2 = ""
-                    Case 9
+                    Case Asc(vbTab)
                         InsertValueIntoCell(dg, SX, SY, vs2)
                         ' Tab moves to the next visible column and stays put at the last column.
                         ' Past the last visible column the values are dropped.
@@ -497,7 +497,7 @@ Public Class DataGridViewLib
                             Loop
                         End If
                         vs2 = ""
-                    Case 10
+                    Case Asc(vbLf)
                     Case Else
                         vs2 = vs2 & vs.Substring(x - 1, 1)
                 End Select

@@ -41,7 +41,7 @@ Public Class Find
   End Sub
 
   Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
-    If e.KeyChar = Chr(13) Then
+    If e.KeyChar = Chr(Keys.Enter) Then
       FindNext()
     End If
   End Sub

@@ -114,14 +114,14 @@ Public Class Pilih2
     End Sub
 
     Private Sub TextBox1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBox1.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             If strsql <> "" Then
                 Dim adp As New SqlDataAdapter(strsql.Replace("#FILTER#", TextBox1.Text.Replace("'", "''")), MainPage.sql_conn)
                 Dim dt As New DataTable
                 adp.Fill(dt)
                 DataGridView1.DataSource = dt
             Else
-                If e.KeyChar = Chr(13) Then
+                If e.KeyChar = Chr(Keys.Enter) Then
                     Find(DataGridView1)
                 End If
             End If
