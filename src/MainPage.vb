@@ -169,7 +169,7 @@ Public Class MainPage
             Exit Sub
         End If
 
-        If txGrossWeight.BackColor = Color.Pink Or txGrossWeight.BackColor = Color.Pink Then
+        If txGrossWeight.BackColor = Color.Pink Then
             MsgBox("Berat invalid")
             Exit Sub
         End If

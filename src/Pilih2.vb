@@ -79,7 +79,7 @@ Public Class Pilih2
             Dim ctr As Short
 
 
-            While 1 > 0
+            While True
                 ctc = .CurrentCellAddress.X
                 Dim Found As Boolean = False
                 For ctr = ct To .RowCount - 1
