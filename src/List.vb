@@ -66,9 +66,9 @@ Public Class List
     End Sub
     Private Sub dg_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyData = Keys.Control + Keys.F Then
-            Dim x As New Find
-            x.DG = Me.DG
-            x.Show()
+            Dim frmFind As New Find
+            frmFind.DG = Me.DG
+            frmFind.Show()
         End If
         If e.KeyCode = Keys.Delete And DG.SelectedRows.Count > 0 Then
             If MainPage.SuperUser Then

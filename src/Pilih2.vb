@@ -48,16 +48,16 @@ Public Class Pilih2
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
         If cf Then
-            Dim hh As String = InputBox("Masukkan CF")
-            If hh = "" Then Exit Sub
-            MainPage.txCigaretteCode.Text = hh
+            Dim code As String = InputBox("Masukkan CF")
+            If code = "" Then Exit Sub
+            MainPage.txCigaretteCode.Text = code
 
             Me.Close()
         Else
             If DataGridView1.ColumnCount = 1 Then
-                Dim hh As String = InputBox("Masukkan Other")
-                If hh = "" Then Exit Sub
-                MainPage.txCigaretteCode.Text = hh
+                Dim code As String = InputBox("Masukkan Other")
+                If code = "" Then Exit Sub
+                MainPage.txCigaretteCode.Text = code
 
                 Me.Close()
             Else
